@@ -1,0 +1,128 @@
+Option Explicit On
+Module modMsg
+	''' <summary>
+	''' Shows the box for code intMsg and returns True, or False if building or showing it raised an
+	''' error.
+	''' </summary>
+	Function SubMsg(ByVal intMsg As Integer) As Boolean
+		Dim strMsg, strTitle As String
+		Dim intStyle As MsgBoxStyle
+
+		On Error GoTo ErrHnd
+		' The box title always follows the main window's caption.
+		strTitle = FrmMain.Text
+		strMsg = ""
+		' A code with no Case leaves the text empty and the style at zero, so a blank OK box still
+		' appears.
+		Select Case intMsg
+			Case 0
+				strMsg = TargetInfo.strTarget & " Updater"
+				strMsg = strMsg & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Version: 0.01"
+				strMsg = strMsg & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Date: 180117A"
+				intStyle = MsgBoxStyle.OkOnly
+			Case 4
+				strMsg = TargetInfo.strTarget & " Boot Loader"
+				strMsg = strMsg & Chr(13) & Chr(10) & Chr(13) & Chr(10)
+				' strBootVer is read by position: characters 1-4 are the version, 5-11 the date,
+				' 12-13 the kind. Mid gives a shorter or empty piece when the value is shorter.
+				strMsg = strMsg & "Version: " & Mid(TargetInfo.strBootVer, 1, 4)
+				strMsg = strMsg & Chr(13) & Chr(10) & Chr(13) & Chr(10)
+				strMsg = strMsg & "Date: " & Mid(TargetInfo.strBootVer, 5, 7)
+				strMsg = strMsg & Chr(13) & Chr(10) & Chr(13) & Chr(10)
+				strMsg = strMsg & "Kind: " & Mid(TargetInfo.strBootVer, 12, 2)
+				strMsg = strMsg & Chr(13) & Chr(10) & Chr(13) & Chr(10)
+				intStyle = MsgBoxStyle.OkOnly
+			Case 5
+				strMsg = TargetInfo.strTarget & " Aplication"
+				strMsg = strMsg & Chr(13) & Chr(10) & Chr(13) & Chr(10)
+				' strAplVer uses the same positions as the boot version, with no kind field.
+				strMsg = strMsg & "Version: " & Mid(TargetInfo.strAplVer, 1, 4)
+				strMsg = strMsg & Chr(13) & Chr(10) & Chr(13) & Chr(10)
+				strMsg = strMsg & "Date: " & Mid(TargetInfo.strAplVer, 5, 7)
+				strMsg = strMsg & Chr(13) & Chr(10) & Chr(13) & Chr(10)
+				intStyle = MsgBoxStyle.OkOnly
+			Case 1
+				strMsg = "Update is successfull." & Chr(13) & "Please turn off the Digital Wireless."
+				intStyle = MsgBoxStyle.Information
+			Case 2
+				strMsg = "ブートモードに入ります。"
+				intStyle = MsgBoxStyle.Information
+			Case 3
+				strMsg = "リセットします。"
+				intStyle = MsgBoxStyle.Information
+			Case 6
+				strMsg = "Writing serial number is successfull."
+				intStyle = MsgBoxStyle.Information
+			Case 7
+				strMsg = "Was appropriate channel plan chosen?"
+				intStyle = MsgBoxStyle.Information Or MsgBoxStyle.OkCancel
+			Case 128	'TextBoxÇÃå¸åÕÇÃÇ›Call
+				strMsg = "Error IP address"
+				intStyle = MsgBoxStyle.Critical
+			Case 129	'TextBoxÇÃå¸åÕÇÃÇ›Call
+				strMsg = "Error Port number"
+				intStyle = MsgBoxStyle.Critical
+			Case 132
+				strMsg = "Unnabled to connect to the target"
+				intStyle = MsgBoxStyle.Critical
+			Case 133
+				strMsg = "Unnabled to disconnect to the target"
+				intStyle = MsgBoxStyle.Critical
+			Case 134
+				strMsg = "Error BOOT_ENTER"
+				intStyle = MsgBoxStyle.Critical
+			Case 135
+				strMsg = "Error REBOOT"
+				intStyle = MsgBoxStyle.Critical
+			Case 256
+				strMsg = "Failed in updating mainCPU."
+				intStyle = MsgBoxStyle.Critical
+			Case 257
+				strMsg = "Failed in updating channel plan."
+				intStyle = MsgBoxStyle.Critical
+			Case 258
+				strMsg = "Failed in updating FPGA."
+				intStyle = MsgBoxStyle.Critical
+			Case 259
+				strMsg = "Failed in updating RmCPU."
+				intStyle = MsgBoxStyle.Critical
+			Case 136
+				strMsg = "ERROR!!"
+				intStyle = MsgBoxStyle.Critical
+			Case 386
+				strMsg = "Please select files"
+				intStyle = MsgBoxStyle.Exclamation
+			Case 387
+				strMsg = "Please select firmware package"
+				intStyle = MsgBoxStyle.Exclamation
+			Case 384	'Registry ÇÃå¸åÕÇÃÇ›Call
+				strMsg = "Please check any checkbox"
+				intStyle = MsgBoxStyle.Exclamation
+			Case 137
+				strMsg = "Udp communication error"
+				intStyle = MsgBoxStyle.Exclamation
+			Case 138
+				strMsg = "Tcp communication error"
+				intStyle = MsgBoxStyle.Exclamation
+			Case 139
+				strMsg = "Failed in writing serial number"
+				intStyle = MsgBoxStyle.Exclamation
+			Case 140
+				strMsg = "ZALMENEX-R01D is not found."
+				strMsg = strMsg & Chr(13) & Chr(10)
+				strMsg = strMsg & "Please check IP Address."
+				intStyle = MsgBoxStyle.Critical
+			Case 512
+				strMsg = "工事中"
+				intStyle = MsgBoxStyle.Exclamation
+		End Select
+		' The call waits until the user closes the box.
+		MsgBox(strMsg, intStyle, strTitle)
+
+		SubMsg = True
+		Exit Function
+
+ErrHnd:
+		SubMsg = False
+	End Function
+End Module
