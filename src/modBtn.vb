@@ -104,10 +104,10 @@ L1:
         End If
 
         Select Case (Target)
-            Case PRODUCT.G91, PRODUCT.G92M, PRODUCT.G92S, PRODUCT.G94
+            Case TARGET_ZALMENEX_R01D, TARGET_ZALMENEX_R02D, TARGET_ZALMENEX_R02DN, TARGET_ZALMENEX_R03D
                 ' Nothing
-            Case PRODUCT.G993
-                ' For G993, readFilePath is passed to CheckPackage here, and GetReadFilePath
+            Case TARGET_RMU_01
+                ' For TARGET_RMU_01, readFilePath is passed to CheckPackage here, and GetReadFilePath
                 ' further down is not called for that target.
                 If Not CheckPackage(FrmMain.LblReadPath.Text, readFilePath) Then
                     ' not file
@@ -164,12 +164,12 @@ L1:
 
         ' choose updaye file path
         Select Case (Target)
-            Case PRODUCT.G91, PRODUCT.G92M, PRODUCT.G92S, PRODUCT.G94
+            Case TARGET_ZALMENEX_R01D, TARGET_ZALMENEX_R02D, TARGET_ZALMENEX_R02DN, TARGET_ZALMENEX_R03D
                 readFilePath = GetReadFilePath()
                 ' buf is set only for these targets, and Update_Ch_Plan is called only for these
                 ' same targets.
                 buf = SetChPlan(readFilePath)
-            Case PRODUCT.G993
+            Case TARGET_RMU_01
                 ' Nothing
             Case Else
                 ' Nothing
@@ -215,7 +215,7 @@ L1:
         End If
 
         Select Case (Target)
-            Case PRODUCT.G91, PRODUCT.G92M, PRODUCT.G92S, PRODUCT.G94
+            Case TARGET_ZALMENEX_R01D, TARGET_ZALMENEX_R02D, TARGET_ZALMENEX_R02DN, TARGET_ZALMENEX_R03D
                 If IsChecked(1) Then
                     If Not Update_Ch_Plan(buf) Then
                         err = &H101 'update error
@@ -224,19 +224,19 @@ L1:
                 End If
         End Select
 
-        ' G993 has no case here, so its FPGA is never written even when box 2 is ticked.
+        ' TARGET_RMU_01 has no case here, so its FPGA is never written even when box 2 is ticked.
         Select Case (Target)
-            Case PRODUCT.G91, PRODUCT.G92M, PRODUCT.G92S
+            Case TARGET_ZALMENEX_R01D, TARGET_ZALMENEX_R02D, TARGET_ZALMENEX_R02DN
                 If IsChecked(2) Then
                     If Not Update_FPGA(readFilePath.fpga) Then
                         err = &H102 'update error
                         GoTo L2
                     End If
                 End If
-            ' G94 has two configuration flashes. Each must be selected before its own image is
+            ' TARGET_ZALMENEX_R03D has two configuration flashes. Each must be selected before its own image is
             ' written: fpga goes to flash 1 and fpga2 to flash 2. A failure at any of the four
             ' steps reports &H102.
-            Case PRODUCT.G94
+            Case TARGET_ZALMENEX_R03D
                 If IsChecked(2) Then
                     'config1
                     If Not Select_Config_Flash(1) Then

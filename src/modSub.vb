@@ -99,7 +99,7 @@ exep:
         ' Dir with a pattern inside the loops would restart it.
         strFileName = Dir(strFilePath & "\*.*", FileAttribute.Normal)
         Select Case modDefine.Target
-            Case modParameter.TYPE_MS4000P_E
+            Case modDefine.TARGET_ZALMENEX_R01D
                 Do Until strFileName = ""
                     ' Tested before the firmware patterns, so a plan file is never taken as a CPU
                     ' or FPGA file. Each file counts at most once.
@@ -135,7 +135,7 @@ exep:
                     End If
                     strFileName = Dir()
                 Loop
-            Case modParameter.TYPE_MS1000P
+            Case modDefine.TARGET_ZALMENEX_R02D
                 Do Until strFileName = ""
                     If InStr(1, strFileName, "Channel_Plan_", vbTextCompare) Then
                         intCpNode = InStr((Len("Channel_Plan_") + 1), strFileName, "_", vbTextCompare) - Len("Channel_Plan_") - 1
@@ -170,7 +170,7 @@ exep:
                 Loop
 
             ' No plans, no FPGA and no found flags here. Only the file count is checked below.
-            Case modParameter.TYPE_MS4000C_with_Fpga
+            Case modDefine.TARGET_RMU_01
                 Do Until strFileName = ""
                     If InStr(1, strFileName, modDefine.TargetInfo.strMainCpu, vbTextCompare) Then
                         ptFileName.mainCpu = strFilePath & "\" & strFileName
@@ -182,7 +182,7 @@ exep:
                     strFileName = Dir()
                 Loop
 
-            Case modParameter.TYPE_MS4000P
+            Case modDefine.TARGET_ZALMENEX_R02DN
                 Do Until strFileName = ""
                     If InStr(1, strFileName, "Channel_Plan_", vbTextCompare) Then
                         ' Plan names end at "[" here. For "Channel_Plan_JP_[1].bin" the "[" is at
@@ -220,7 +220,7 @@ exep:
                     strFileName = Dir()
                 Loop
 
-            Case modParameter.TYPE_MS4000P_HWAL
+            Case modDefine.TARGET_ZALMENEX_R03D
 
                 Do Until strFileName = ""
                     If InStr(1, strFileName, "Channel_Plan_", vbTextCompare) Then
@@ -263,7 +263,7 @@ exep:
         End Select
 
         Select Case modDefine.Target
-            Case modParameter.TYPE_MS4000P_E, modParameter.TYPE_MS1000P, modParameter.TYPE_MS4000P, modParameter.TYPE_MS4000P_HWAL
+            Case modDefine.TARGET_ZALMENEX_R01D, modDefine.TARGET_ZALMENEX_R02D, modDefine.TARGET_ZALMENEX_R02DN, modDefine.TARGET_ZALMENEX_R03D
                 ' Needs at least intFileNum matches, at least one plan, and main CPU, FPGA and RM
                 ' CPU all found.
                 If intFileCnt >= modDefine.TargetInfo.intFileNum And intChPlanCnt <> 0 Then
@@ -278,7 +278,7 @@ exep:
                     End If
                 End If
 
-            Case modParameter.TYPE_MS4000C_with_Fpga
+            Case modDefine.TARGET_RMU_01
                 ' This target needs exactly intFileNum matches.
                 If intFileCnt = modDefine.TargetInfo.intFileNum Then
                     ChkResult = True
@@ -338,15 +338,15 @@ exep:
         Dim strTiltle As String
 
         ' KibanType 0 on this model gets its own title.
-        If (modDefine.Target = modParameter.TYPE_MS4000P) And (modDefine.KibanType = 0) Then
+        If (modDefine.Target = modDefine.TARGET_ZALMENEX_R02DN) And (modDefine.KibanType = 0) Then
             strTiltle = modDefine.TargetInfo.strTarget & " Updater for 原理試作基板"
         Else
             strTiltle = modDefine.TargetInfo.strTarget & " Updater"
         End If
 
         Select Case modDefine.Target
-            Case modParameter.TYPE_MS4000P_E, modParameter.TYPE_MS1000P, modParameter.TYPE_MS4000P, modParameter.TYPE_MS4000P_HWAL
-            Case modParameter.TYPE_MS4000C_with_Fpga
+            Case modDefine.TARGET_ZALMENEX_R01D, modDefine.TARGET_ZALMENEX_R02D, modDefine.TARGET_ZALMENEX_R02DN, modDefine.TARGET_ZALMENEX_R03D
+            Case modDefine.TARGET_RMU_01
                 FrmMain.ChkChPlan.Visible = False
                 FrmMain.ChkFPGA.Visible = False
                 FrmMain.LblChPlan.Visible = False
@@ -356,7 +356,7 @@ exep:
 
         ' This branch follows GuiType, which can differ from Target. This GUI shows the
         ' serial-number controls and hides port and connect. Every other GUI does the reverse.
-        If modDefine.GuiType = modParameter.TYPE_MS4000C_with_Fpga Then
+        If modDefine.GuiType = modDefine.GUI_TYPE_SERVICE Then
             FrmMain.DebugToolStripMenuItem.Visible = False
             FrmMain.LblPort.Visible = False
             FrmMain.MaskedTxtPortNo.Visible = False
@@ -394,7 +394,7 @@ exep:
 
         ' Compact layout for the serial-number GUI. The positions assume the controls that
         ' InitForm hides.
-        If modDefine.GuiType = modParameter.TYPE_MS4000C_with_Fpga Then
+        If modDefine.GuiType = modDefine.GUI_TYPE_SERVICE Then
             FrmMain.Height = 220
             FrmMain.BtnConnect.Visible = False
             FrmMain.LblSerial.Location = lblSerial_Pos
@@ -419,13 +419,13 @@ exep:
         FrmMain.Width = wid
     End Sub
     ''' <summary>
-    ''' Reads "/d &lt;folder&gt;", "/c &lt;plan&gt;" and "/p &lt;ip&gt;". The whole command line is
-    ''' split on "/", so element 0 is the program path, and a "/" inside a value splits it. Options
+    ''' Reads "/d &lt;folder&gt;", "/c &lt;plan&gt;" and "/p &lt;ip&gt;". The arguments after the program
+    ''' path are split on "/", so element 0 is what stands before the first option, and a "/" inside a value splits it. Options
     ''' run in order, so /d must come before /c: /c searches the plan list that /d fills.
     ''' </summary>
     Public Sub GetCommandLine()
         Dim strCommandLine As String = Environment.CommandLine
-        Dim strArray() As String = Environment.CommandLine.Split("/")
+        Dim strArray() As String = (" " & String.Join(" ", Environment.GetCommandLineArgs(), 1, Environment.GetCommandLineArgs().Length - 1)).Split("/")
         Dim iCounter As Short
         Dim strData As String
         Dim strChPlan As String
@@ -454,7 +454,7 @@ exep:
                 If strData.EndsWith("\") = False Then strData = strData & "\"
                 FrmMain.LblReadPath.Text = strData
                 Select Case modDefine.Target
-                    Case modParameter.TYPE_MS4000P_E, modParameter.TYPE_MS1000P, modParameter.TYPE_MS4000P, modParameter.TYPE_MS4000P_HWAL
+                    Case modDefine.TARGET_ZALMENEX_R01D, modDefine.TARGET_ZALMENEX_R02D, modDefine.TARGET_ZALMENEX_R02DN, modDefine.TARGET_ZALMENEX_R03D
                         If modSub.CheckPackage(FrmMain.LblReadPath.Text, m_strFilePath) = True Then
                             bRet = modEthernet.IsConnect()
                             If bRet = True Then
@@ -466,7 +466,7 @@ exep:
                             Call modMsg.SubMsg(387)
                         End If
 
-                    Case modParameter.TYPE_MS4000C_with_Fpga
+                    Case modDefine.TARGET_RMU_01
                         ' nop
 
                 End Select

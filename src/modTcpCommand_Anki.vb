@@ -27,13 +27,13 @@ Module modTcpCommand_Anki
         On Error GoTo exep
 
         Select Case rw
-            Case MULTI_RW_W
+            Case PACKET_READ
                 ReDim pDataArray(10)
-            Case MULTI_RW_DATA
+            Case PACKET_WRITE
                 ReDim pDataArray(13)
         End Select
 
-        ' This is the byte count sent: 10 for a write, 13 with data. The length field subtracts
+        ' This is the byte count sent: 10 for a read, 13 with data. The length field subtracts
         ' the 7-byte header and the 2-byte &HAA trailer: 10 - 9 = 1, 13 - 9 = 4.
         datalength = UBound(pDataArray)
         pDataArray(0) = &H3
@@ -45,11 +45,11 @@ Module modTcpCommand_Anki
         pDataArray(6) = (datalength - 9) Mod &H100&
 
         Select Case rw
-            Case MULTI_RW_W
+            Case PACKET_READ
                 pDataArray(7) = &HFF
                 pDataArray(8) = &HAA
                 pDataArray(9) = &HAA
-            Case MULTI_RW_DATA
+            Case PACKET_WRITE
                 With FrmMain
                     Dim buf As String = .TxtSerialNo.Text
                     sn = Integer.Parse(buf)
@@ -68,7 +68,7 @@ Module modTcpCommand_Anki
 
         If modEthernet_Anki.TcpSendPacket_Anki(pDataArray, datalength, byDataSet, rcvLength) = True Then
             If byDataSet(3) = &H41 Then
-                If rw = MULTI_RW_W Then
+                If rw = PACKET_READ Then
                     For ii = 0 To UBound(pDataDetail)
                         ' /--- byDataSet(7)・・・関数のコマンド名以外が始まる位置
                         pDataDetail(ii) = byDataSet(&H7& + ii)

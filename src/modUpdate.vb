@@ -34,11 +34,11 @@ Module modUpdate
         If getCfgFlashType() = False Then GoTo JumpUpdate_FPGA
 
         Select Case Target
-            ' VFP and CPRI write the bytes as parsed.
-            Case E_TARGET.VFP, E_TARGET.CPRI
-            ' OBSAI converts bytes with FncChangeMsbLsb only when ConfigurationRomId is &H20.
-            ' E_UTRAN always converts.
-            Case E_TARGET.OBSAI
+            ' R01D and R02D write the bytes as parsed.
+            Case TARGET_ZALMENEX_R01D, TARGET_ZALMENEX_R02D
+            ' R02DN converts bytes with FncChangeMsbLsb only when ConfigurationRomId is &H20.
+            ' R03D always converts.
+            Case TARGET_ZALMENEX_R02DN
                 If ConfigurationRomId = &H20 Then
                     For i = 0 To UBound(tData)
                         For j = 0 To UBound(tData(i).data)
@@ -46,7 +46,7 @@ Module modUpdate
                         Next
                     Next
                 End If
-            Case E_TARGET.E_UTRAN
+            Case TARGET_ZALMENEX_R03D
                 For i = 0 To UBound(tData)
                     For j = 0 To UBound(tData(i).data)
                         tData(i).data(j) = FncChangeMsbLsb(CByte(tData(i).data(j)))
@@ -66,7 +66,7 @@ Module modUpdate
         If eraseFpgaCfg() = False Then GoTo JumpUpdate_FPGA
         If writeFpgaCfg(tData) = False Then GoTo JumpUpdate_FPGA
         If readFpgaCfg(tData_Verify) = False Then GoTo JumpUpdate_FPGA
-        If verifyData(E_TYPE.SUB_TYPE_CE, tData, tData_Verify) = False Then GoTo JumpUpdate_FPGA
+        If verifyData(VERIFY_FPGA, tData, tData_Verify) = False Then GoTo JumpUpdate_FPGA
 
         Return True
 
@@ -179,7 +179,7 @@ JumpMakeFpgaCfgData:
 
         On Error GoTo JumpGetCfgFlashType
         SetProgressBarValue(0)
-        ControlBarStyleProgressBar(E_STATIC.NON_CHANGE)
+        ControlBarStyleProgressBar(STYLE_MARQUEE)
         PutProgressBarMsg("FPGA Update :" & vbCrLf & "Making update data ...")
 
         If CmdCfgFlashTypeRead() = False Then Return False
@@ -202,17 +202,17 @@ JumpGetCfgFlashType:
 
         On Error GoTo JumpEraseFpgaCfg
         SetProgressBarValue(0)
-        ControlBarStyleProgressBar(E_STATIC.CHANGE)
+        ControlBarStyleProgressBar(STYLE_BLOCKS)
         PutProgressBarMsg("FPGA Update :" & vbCrLf & "Erasing old data ...")
 
         Select Case Target
-            Case E_TARGET.VFP, E_TARGET.CPRI
+            Case TARGET_ZALMENEX_R01D, TARGET_ZALMENEX_R02D
                 Address = 0
                 End_Address = 15
-            Case E_TARGET.OBSAI
+            Case TARGET_ZALMENEX_R02DN
                 Address = 0
                 End_Address = 31
-            Case E_TARGET.E_UTRAN
+            Case TARGET_ZALMENEX_R03D
                 Address = 0
                 End_Address = 254
         End Select
@@ -236,7 +236,7 @@ JumpEraseFpgaCfg:
         Dim i As Integer
         On Error GoTo JumpWriteRmFlash
         SetProgressBarValue(0)
-        ControlBarStyleProgressBar(E_STATIC.CHANGE)
+        ControlBarStyleProgressBar(STYLE_BLOCKS)
         PutProgressBarMsg("FPGA Update :" & vbCrLf & "Writing update data ...")
 
         For i = 0 To UBound(tWriteData)
@@ -261,7 +261,7 @@ JumpWriteRmFlash:
         Dim i As Integer
         On Error GoTo JumpReadRmFlash
         SetProgressBarValue(0)
-        ControlBarStyleProgressBar(E_STATIC.CHANGE)
+        ControlBarStyleProgressBar(STYLE_BLOCKS)
         PutProgressBarMsg("FPGA Update :" & vbCrLf & "Reading update data ...")
 
         For i = 0 To UBound(ptReadData)
@@ -346,7 +346,7 @@ JumpSelctCfgFlash:
         If eraseRmCpu() = False Then GoTo JumpUpdate_RmCPU
         If writeRmCpu(tData) = False Then GoTo JumpUpdate_RmCPU
         If readRmCpu(tData_Verify) = False Then GoTo JumpUpdate_RmCPU
-        If verifyData(E_TYPE.SUB_TYPE_RM, tData, tData_Verify) = False Then GoTo JumpUpdate_RmCPU
+        If verifyData(VERIFY_RM_CPU, tData, tData_Verify) = False Then GoTo JumpUpdate_RmCPU
 
         Return True
 
@@ -429,7 +429,7 @@ JumpMakeRmCpuData:
 
         On Error GoTo JumperaseRmCPU
         SetProgressBarValue(0)
-        ControlBarStyleProgressBar(E_STATIC.CHANGE)
+        ControlBarStyleProgressBar(STYLE_BLOCKS)
         PutProgressBarMsg("Remote CPU Update :" & vbCrLf & "Erasing old data ...")
 
         ' The type read comes before the bulk erase, and either failing returns False.
@@ -454,7 +454,7 @@ JumperaseRmCPU:
         Dim i As Integer
         On Error GoTo JumpWriteRmCPU
         SetProgressBarValue(0)
-        ControlBarStyleProgressBar(E_STATIC.CHANGE)
+        ControlBarStyleProgressBar(STYLE_BLOCKS)
         PutProgressBarMsg("Remote CPU Update :" & vbCrLf & "Writing update data ...")
 
         For i = 0 To UBound(tWriteData)
@@ -477,7 +477,7 @@ JumpWriteRmCPU:
         Dim i As Integer
         On Error GoTo JumpReadRmCPU
         SetProgressBarValue(0)
-        ControlBarStyleProgressBar(E_STATIC.CHANGE)
+        ControlBarStyleProgressBar(STYLE_BLOCKS)
         PutProgressBarMsg("Remote CPU Update :" & vbCrLf & "Reading update data ...")
 
         For i = 0 To UBound(ptReadData)
@@ -526,7 +526,7 @@ JumpReadRmCPU:
         ' There is no erase step. Pages are written directly, 32 bytes each.
         If writeChPlan(tData) = False Then GoTo JumpUpdate_ChPlan
         If readChPlan(tData_Verify) = False Then GoTo JumpUpdate_ChPlan
-        If verifyData(E_TYPE.SUB_TYPE_EP, tData, tData_Verify) = False Then GoTo JumpUpdate_ChPlan
+        If verifyData(VERIFY_CH_PLAN, tData, tData_Verify) = False Then GoTo JumpUpdate_ChPlan
 
         Return True
 
@@ -554,10 +554,10 @@ JumpUpdate_ChPlan:
         On Error GoTo JumpMakeChPlanData
 
         Select Case Target
-            Case E_TARGET.VFP, E_TARGET.CPRI
+            Case TARGET_ZALMENEX_R01D, TARGET_ZALMENEX_R02D
                 intAddressStart = &H200
                 intAddressEnd = &H1FFF
-            Case E_TARGET.OBSAI, E_TARGET.E_UTRAN
+            Case TARGET_ZALMENEX_R02DN, TARGET_ZALMENEX_R03D
                 intAddressStart = &H600
                 intAddressEnd = &H7FFF
         End Select
@@ -578,8 +578,8 @@ JumpUpdate_ChPlan:
                     cIndex = CInt("&H" & Mid(str, 2, 2))
                     uFileAddrLow = "&H" & Mid(str, 4, 4)
                     ' Any data record whose 16-bit offset lies outside the target window rejects
-                    ' the whole file. The window is &H200 to &H1FFF for VFP and CPRI, and &H600 to
-                    ' &H7FFF for OBSAI and E_UTRAN. The upper 16 bits from type 4 records are not
+                    ' the whole file. The window is &H200 to &H1FFF for R01D and R02D, and &H600 to
+                    ' &H7FFF for R02DN and R03D. The upper 16 bits from type 4 records are not
                     ' checked.
                     If uFileAddrLow < intAddressStart Or uFileAddrLow > intAddressEnd Then
                         Return False
@@ -643,7 +643,7 @@ JumpMakeChPlanData:
         Dim i As Integer
         On Error GoTo JumpWriteChPlan
         SetProgressBarValue(0)
-        ControlBarStyleProgressBar(E_STATIC.CHANGE)
+        ControlBarStyleProgressBar(STYLE_BLOCKS)
         PutProgressBarMsg("Channel plan Update :" & vbCrLf & "Writing update data ...")
 
         For i = 0 To UBound(tWriteData)
@@ -666,7 +666,7 @@ JumpWriteChPlan:
         Dim i As Integer
         On Error GoTo JumpReadChPlan
         SetProgressBarValue(0)
-        ControlBarStyleProgressBar(E_STATIC.CHANGE)
+        ControlBarStyleProgressBar(STYLE_BLOCKS)
         PutProgressBarMsg("Channel plan Update :" & vbCrLf & "Reading update data ...")
 
         For i = 0 To UBound(ptReadData)
@@ -699,10 +699,10 @@ JumpReadChPlan:
         If ReadFile(0, strFilePath, strFileData) = False Then Return False
 
 
-        ' VFP, VFP2 and CPRI take S-record files with pages pre-allocated from a size scan. OBSAI
-        ' and E_UTRAN take Intel HEX with pages appended while parsing. Both use 1024-byte pages.
+        ' R01D, RMU-01 and R02D take S-record files with pages pre-allocated from a size scan. R02DN
+        ' and R03D take Intel HEX with pages appended while parsing. Both use 1024-byte pages.
         Select Case Target
-            Case E_TARGET.VFP, E_TARGET.VFP2, E_TARGET.CPRI
+            Case TARGET_ZALMENEX_R01D, TARGET_RMU_01, TARGET_ZALMENEX_R02D
 
                 lSize = getDataSizeFromMotFile(strFileData)
 
@@ -720,7 +720,7 @@ JumpReadChPlan:
                     If makeMainCpuData(strFileData, tData) = False Then GoTo JumpUpdate_MainCPU
                 End If
 
-            Case E_TARGET.OBSAI, E_TARGET.E_UTRAN
+            Case TARGET_ZALMENEX_R02DN, TARGET_ZALMENEX_R03D
 
                 ReDim tData(0)
                 ReDim tData(0).data(1023)
@@ -750,7 +750,7 @@ JumpReadChPlan:
         If eraseMainCpuAplArea() = False Then GoTo JumpUpdate_MainCPU
         If writeMainCpuAplArea(tData) = False Then GoTo JumpUpdate_MainCPU
         If readMainCpuAplArea(tDataVerify) = False Then GoTo JumpUpdate_MainCPU
-        If verifyData(E_TYPE.SUB_TYPE_MA, tData, tDataVerify) = False Then GoTo JumpUpdate_MainCPU
+        If verifyData(VERIFY_MAIN_CPU, tData, tDataVerify) = False Then GoTo JumpUpdate_MainCPU
 
         Return True
 
@@ -1036,21 +1036,21 @@ JumpMakeMainCpuDataHex:
         On Error GoTo JumperaseMainCPU
 
         Select Case Target
-            Case E_TARGET.VFP, E_TARGET.CPRI
+            Case TARGET_ZALMENEX_R01D, TARGET_ZALMENEX_R02D
                 Address = &H8
                 End_Address = &H20
-            Case E_TARGET.OBSAI, E_TARGET.E_UTRAN
+            Case TARGET_ZALMENEX_R02DN, TARGET_ZALMENEX_R03D
                 Address = &H20
                 End_Address = &HFF
         End Select
 
         SetProgressBarValue(0)
-        ControlBarStyleProgressBar(E_STATIC.CHANGE)
+        ControlBarStyleProgressBar(STYLE_BLOCKS)
         PutProgressBarMsg("MAIN CPU Update :" & vbCrLf & "Erasing old data ...")
 
         ' Erases every sector index from Address through End_Address inclusive. That is &H08 to
-        ' &H20 (25 sectors) for VFP and CPRI, and &H20 to &HFF (224 sectors) for OBSAI and
-        ' E_UTRAN.
+        ' &H20 (25 sectors) for R01D and R02D, and &H20 to &HFF (224 sectors) for R02DN and
+        ' R03D.
         For i = Address To End_Address
             My.Application.DoEvents()
             If CmdMainCpuFlashSectorErase(CByte(i)) = False Then
@@ -1071,7 +1071,7 @@ JumperaseMainCPU:
         Dim i As Integer
         On Error GoTo JumpWriteMainCPU
         SetProgressBarValue(0)
-        ControlBarStyleProgressBar(E_STATIC.CHANGE)
+        ControlBarStyleProgressBar(STYLE_BLOCKS)
         PutProgressBarMsg("MAIN CPU Update :" & vbCrLf & "Writing update data ...")
 
         For i = 0 To UBound(tWriteData)
@@ -1094,7 +1094,7 @@ JumpWriteMainCPU:
         Dim i As Integer
         On Error GoTo JumpReadMainCPU
         SetProgressBarValue(0)
-        ControlBarStyleProgressBar(E_STATIC.CHANGE)
+        ControlBarStyleProgressBar(STYLE_BLOCKS)
         PutProgressBarMsg("MAIN CPU Update :" & vbCrLf & "Reading update data ...")
 
         For i = 0 To UBound(ptReadData)
@@ -1126,18 +1126,18 @@ JumpReadMainCPU:
         On Error GoTo JumpVerifyData
         ' An unlisted type leaves the progress message without a prefix.
         Select Case [type]
-            Case E_TYPE.SUB_TYPE_MA
+            Case VERIFY_MAIN_CPU
                 str = "MAIN CPU Update :"
-            Case E_TYPE.SUB_TYPE_CE
+            Case VERIFY_FPGA
                 str = "FPGA Update :"
-            Case E_TYPE.SUB_TYPE_RM
+            Case VERIFY_RM_CPU
                 str = "Remote CPU Update :"
-            Case E_TYPE.SUB_TYPE_EP
+            Case VERIFY_CH_PLAN
                 str = "Channel plan Update :"
         End Select
 
         SetProgressBarValue(0)
-        ControlBarStyleProgressBar(E_STATIC.CHANGE)
+        ControlBarStyleProgressBar(STYLE_BLOCKS)
         PutProgressBarMsg(str & vbCrLf & "Verifying update data ...")
 
         For i = 0 To UBound(tWriteData)
