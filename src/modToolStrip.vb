@@ -92,7 +92,7 @@ Module modToolStrip
     ''' <param name="bApl">Apl Versionの設定値</param>
     ''' <remarks>共通要素</remarks>
     Public Sub ControlTlAplVersion(bApl As Boolean)
-        FrmMain.AplVersionToolStripMenuItem.Enabled = False
+        FrmMain.AplVersionToolStripMenuItem.Enabled = bApl
     End Sub
 #End Region
 

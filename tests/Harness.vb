@@ -63,3 +63,127 @@ Module Harness
         Next
     End Sub
 End Module
+
+''' <summary>
+''' The receiver unit stand-in, started as its own process with the options given; keeps the lines
+''' it prints. Dispose leaves the program disconnected, then stops it.
+''' </summary>
+Public Class Unit
+    Implements IDisposable
+    Private ReadOnly Lines As New List(Of String)
+    Private ReadOnly Proc As Process
+
+    Public Sub New(ParamArray options() As String)
+        Dim ready As New ManualResetEventSlim
+        Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ReceiverUnit.exe")
+        Proc = New Process With {.StartInfo = New ProcessStartInfo("mono", """" & exe & """ " & String.Join(" ", options)) With {.UseShellExecute = False, .RedirectStandardOutput = True}}
+        AddHandler Proc.OutputDataReceived, Sub(sender, e)
+                                                If e.Data Is Nothing Then Return
+                                                SyncLock Lines
+                                                    Lines.Add(e.Data)
+                                                End SyncLock
+                                                If e.Data.StartsWith("listening") Then ready.Set()
+                                            End Sub
+        Proc.Start()
+        Proc.BeginOutputReadLine()
+        If Not ready.Wait(30000) Then Throw New TimeoutException("the stand-in did not start")
+    End Sub
+
+    ''' <summary>How many lines the stand-in printed that start with text, after a moment for them to arrive.</summary>
+    Public Function Count(ByVal text As String) As Integer
+        Thread.Sleep(300)
+        SyncLock Lines
+            Return Lines.Where(Function(l) l.StartsWith(text)).Count()
+        End SyncLock
+    End Function
+
+    ''' <summary>Waits up to timeout for a line that starts with text.</summary>
+    Public Function WaitFor(ByVal text As String, ByVal timeout As TimeSpan) As Boolean
+        Dim until As Date = Date.Now + timeout
+        Do While Date.Now < until
+            If Count(text) > 0 Then Return True
+        Loop
+        Return False
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        OnUi(Sub()
+                 If modEthernet.IsConnect() Then modEthernet.DisconnectTarget()
+             End Sub)
+        Proc.Kill()
+        Proc.WaitForExit()
+    End Sub
+End Class
+
+''' <summary>Helpers that drive the form as a user does, and write firmware packages.</summary>
+Module Drive
+    ''' <summary>Points the IP box at the stand-in and presses Connect.</summary>
+    Public Sub Connect()
+        Form.MaskedTxtIP.Text = "127.000.000.001"
+        modBtn.Btn_Connect_Disconnect_Job()
+        Assert.Equal("Disconnect", Form.BtnConnect.Text)
+    End Sub
+
+    ''' <summary>File > Open File on folder: the dialog is closed at once and its SelectedPath stays.</summary>
+    Public Sub OpenFolder(ByVal folder As String)
+        Form.FolderBrowserDialog1.SelectedPath = folder
+        modToolStrip.Tl_OpenFile_Job()
+    End Sub
+
+    Public Function NewFolder() As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "lanrerix-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    ''' <summary>count bytes that differ with seed.</summary>
+    Public Function Bytes(ByVal count As Integer, ByVal seed As Integer) As Byte()
+        Return Enumerable.Range(0, count).Select(Function(i) CByte((i * 7 + seed) Mod 256)).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Intel HEX: a record of type addressType (4 upper address, 2 segment) holding upper, data
+    ''' records of 16 bytes from offset, and the end record.
+    ''' </summary>
+    Public Function IntelHex(ByVal addressType As Byte, ByVal upper As Integer, ByVal offset As Integer, ByVal data() As Byte) As String
+        Dim lines As New List(Of String) From {Record(addressType, 0, {CByte(upper \ 256), CByte(upper Mod 256)})}
+        For i = 0 To data.Length - 1 Step 16
+            lines.Add(Record(0, offset + i, data.Skip(i).Take(16).ToArray()))
+        Next
+        lines.Add(Record(1, 0, {}))
+        Return String.Join(vbCrLf, lines) & vbCrLf
+    End Function
+
+    Private Function Record(ByVal type As Byte, ByVal address As Integer, ByVal data() As Byte) As String
+        Dim all() As Byte = {CByte(data.Length), CByte(address \ 256), CByte(address Mod 256), type}.Concat(data).ToArray()
+        Dim sum As Byte = CByte((256 - all.Sum(Function(b) CInt(b)) Mod 256) Mod 256)
+        Return ":" & String.Concat(all.Concat({sum}).Select(Function(b) b.ToString("X2")))
+    End Function
+
+    Public ReadOnly MainCpuImage() As Byte = Bytes(2560, 1)
+    Public ReadOnly RmImage() As Byte = Bytes(600, 2)
+    Public ReadOnly Fpga1Image() As Byte = Bytes(512, 3)
+    Public ReadOnly Fpga2Image() As Byte = Bytes(512, 4)
+    Public ReadOnly PlanXX() As Byte = Bytes(64, 5)
+    Public ReadOnly PlanYY() As Byte = Bytes(64, 6)
+
+    ''' <summary>
+    ''' A new R03D package: main CPU at &amp;H20000, RM CPU, both FPGA images, plans XX and YY at
+    ''' &amp;H600. version tells the file names apart, and so their order in a listing.
+    ''' </summary>
+    Public Function R03DPackage(Optional ByVal version As Integer = 0) As String
+        Dim folder As String = NewFolder()
+        Put(folder, "fw_ZALMENEX-R03D_CPU_2." & version & ".hex", IntelHex(4, 2, 0, MainCpuImage))
+        Put(folder, "fw_ZALMENEX-R01D_RM_1." & version & ".hex", IntelHex(2, 0, 0, RmImage))
+        Put(folder, "fw_ZALMENEX-R03D_FPGA1_2." & version & ".hex", IntelHex(4, 0, 0, Fpga1Image))
+        Put(folder, "fw_ZALMENEX-R03D_FPGA2_2." & version & ".hex", IntelHex(4, 0, 0, Fpga2Image))
+        Put(folder, "Channel_Plan_XX_[" & version & "].hex", IntelHex(4, 0, &H600, PlanXX))
+        Put(folder, "Channel_Plan_YY_[" & version & "].hex", IntelHex(4, 0, &H600, PlanYY))
+        Return folder
+    End Function
+
+    ''' <summary>Writes text to folder\name.</summary>
+    Public Sub Put(ByVal folder As String, ByVal name As String, ByVal text As String)
+        File.WriteAllText(Path.Combine(folder, name), text)
+    End Sub
+End Module
