@@ -110,7 +110,7 @@ exep:
                         ' skipped.
                         intCpNode = InStr((Len("Channel_Plan_") + 1), strFileName, "_", vbTextCompare) - Len("Channel_Plan_") - 1
                         If intCpNode > 0 And intCpNode < Len(strFileName) Then
-                            chPlanFilePath(intFileCnt) = strFilePath & "\" & strFileName
+                            chPlanFilePath(intChPlanCnt) = strFilePath & "\" & strFileName
                             strChPlan = Mid(strFileName, Len("Channel_Plan_") + 1, intCpNode)
                             Call modComboBox.AddItemComboBox(strChPlan)
                             If intChPlanCnt = 0 Then
@@ -140,7 +140,7 @@ exep:
                     If InStr(1, strFileName, "Channel_Plan_", vbTextCompare) Then
                         intCpNode = InStr((Len("Channel_Plan_") + 1), strFileName, "_", vbTextCompare) - Len("Channel_Plan_") - 1
                         If intCpNode > 0 And intCpNode < Len(strFileName) Then
-                            chPlanFilePath(intFileCnt) = strFilePath & "\" & strFileName
+                            chPlanFilePath(intChPlanCnt) = strFilePath & "\" & strFileName
                             strChPlan = Mid(strFileName, Len("Channel_Plan_") + 1, intCpNode)
                             Call modComboBox.AddItemComboBox(strChPlan)
                             If intChPlanCnt = 0 Then
@@ -190,7 +190,7 @@ exep:
                         ' below.
                         intCpNode = InStr((Len("Channel_Plan_") + 1), strFileName, "[", vbTextCompare) - Len("Channel_Plan_") - 1
                         If intCpNode > 0 And intCpNode < Len(strFileName) Then
-                            chPlanFilePath(intFileCnt) = strFilePath & "\" & strFileName
+                            chPlanFilePath(intChPlanCnt) = strFilePath & "\" & strFileName
                             strChPlan = Mid(strFileName, Len("Channel_Plan_") + 1, intCpNode)
                             If Mid(strChPlan, intCpNode, 1) = "_" Then
                                 strChPlan = Left(strChPlan, intCpNode - 1)
@@ -226,7 +226,7 @@ exep:
                     If InStr(1, strFileName, "Channel_Plan_", vbTextCompare) Then
                         intCpNode = InStr((Len("Channel_Plan_") + 1), strFileName, "[", vbTextCompare) - Len("Channel_Plan_") - 1
                         If intCpNode > 0 And intCpNode < Len(strFileName) Then
-                            chPlanFilePath(intFileCnt) = strFilePath & "\" & strFileName
+                            chPlanFilePath(intChPlanCnt) = strFilePath & "\" & strFileName
                             strChPlan = Mid(strFileName, Len("Channel_Plan_") + 1, intCpNode)
                             If Mid(strChPlan, intCpNode, 1) = "_" Then
                                 strChPlan = Left(strChPlan, intCpNode - 1)

@@ -1036,7 +1036,7 @@ JumpMakeMainCpuDataHex:
         On Error GoTo JumperaseMainCPU
 
         Select Case Target
-            Case TARGET_ZALMENEX_R01D, TARGET_ZALMENEX_R02D
+            Case TARGET_ZALMENEX_R01D, TARGET_RMU_01, TARGET_ZALMENEX_R02D
                 Address = &H8
                 End_Address = &H20
             Case TARGET_ZALMENEX_R02DN, TARGET_ZALMENEX_R03D
@@ -1049,7 +1049,7 @@ JumpMakeMainCpuDataHex:
         PutProgressBarMsg("MAIN CPU Update :" & vbCrLf & "Erasing old data ...")
 
         ' Erases every sector index from Address through End_Address inclusive. That is &H08 to
-        ' &H20 (25 sectors) for R01D and R02D, and &H20 to &HFF (224 sectors) for R02DN and
+        ' &H20 (25 sectors) for R01D, RMU-01 and R02D, and &H20 to &HFF (224 sectors) for R02DN and
         ' R03D.
         For i = Address To End_Address
             My.Application.DoEvents()

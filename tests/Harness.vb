@@ -66,7 +66,7 @@ End Module
 
 ''' <summary>
 ''' The receiver unit stand-in, started as its own process with the options given; keeps the lines
-''' it prints. Dispose leaves the program disconnected, then stops it.
+''' it prints. Dispose presses Disconnect where the program is connected, then stops it.
 ''' </summary>
 Public Class Unit
     Implements IDisposable
@@ -108,7 +108,7 @@ Public Class Unit
 
     Public Sub Dispose() Implements IDisposable.Dispose
         OnUi(Sub()
-                 If modEthernet.IsConnect() Then modEthernet.DisconnectTarget()
+                 If Form.BtnConnect.Text = "Disconnect" Then modBtn.Btn_Connect_Disconnect_Job()
              End Sub)
         Proc.Kill()
         Proc.WaitForExit()
@@ -124,10 +124,12 @@ Module Drive
         Assert.Equal("Disconnect", Form.BtnConnect.Text)
     End Sub
 
-    ''' <summary>File > Open File on folder: the dialog is closed at once and its SelectedPath stays.</summary>
+    ''' <summary>File > Open File on folder: the dialog is closed at once, its SelectedPath stays, and no message follows.</summary>
     Public Sub OpenFolder(ByVal folder As String)
         Form.FolderBrowserDialog1.SelectedPath = folder
         modToolStrip.Tl_OpenFile_Job()
+        Assert.Equal({"Browse For Folder"}, Messages)
+        Messages.Clear()
     End Sub
 
     Public Function NewFolder() As String
@@ -160,10 +162,10 @@ Module Drive
         Return ":" & String.Concat(all.Concat({sum}).Select(Function(b) b.ToString("X2")))
     End Function
 
-    Public ReadOnly MainCpuImage() As Byte = Bytes(2560, 1)
-    Public ReadOnly RmImage() As Byte = Bytes(600, 2)
-    Public ReadOnly Fpga1Image() As Byte = Bytes(512, 3)
-    Public ReadOnly Fpga2Image() As Byte = Bytes(512, 4)
+    Public ReadOnly MainCpuImage() As Byte = Bytes(1040, 1)
+    Public ReadOnly RmImage() As Byte = Bytes(272, 2)
+    Public ReadOnly Fpga1Image() As Byte = Bytes(272, 3)
+    Public ReadOnly Fpga2Image() As Byte = Bytes(272, 4)
     Public ReadOnly PlanXX() As Byte = Bytes(64, 5)
     Public ReadOnly PlanYY() As Byte = Bytes(64, 6)
 
@@ -181,6 +183,30 @@ Module Drive
         Put(folder, "Channel_Plan_YY_[" & version & "].hex", IntelHex(4, 0, &H600, PlanYY))
         Return folder
     End Function
+
+    ''' <summary>Motorola S-records: S0, S3 records of 16 bytes from address, S7.</summary>
+    Public Function SRecords(ByVal address As Integer, ByVal data() As Byte) As String
+        Dim lines As New List(Of String) From {SRecord("S0", {0, 0}, {})}
+        For i = 0 To data.Length - 1 Step 16
+            lines.Add(SRecord("S3", BitConverter.GetBytes(address + i).Reverse().ToArray(), data.Skip(i).Take(16).ToArray()))
+        Next
+        lines.Add(SRecord("S7", {0, 0, 0, 0}, {}))
+        Return String.Join(vbCrLf, lines) & vbCrLf
+    End Function
+
+    Private Function SRecord(ByVal kind As String, ByVal address() As Byte, ByVal data() As Byte) As String
+        Dim all() As Byte = {CByte(address.Length + data.Length + 1)}.Concat(address).Concat(data).ToArray()
+        Dim sum As Byte = CByte(255 - all.Sum(Function(b) CInt(b)) Mod 256)
+        Return kind & String.Concat(all.Concat({sum}).Select(Function(b) b.ToString("X2")))
+    End Function
+
+    ''' <summary>Ticks the parts to update as a user does.</summary>
+    Public Sub Tick(ByVal mainCpu As Boolean, ByVal chPlan As Boolean, ByVal fpga As Boolean, ByVal rmCpu As Boolean)
+        Form.ChkMainCPU.Checked = mainCpu
+        Form.ChkChPlan.Checked = chPlan
+        Form.ChkFPGA.Checked = fpga
+        Form.ChkRmCPU.Checked = rmCpu
+    End Sub
 
     ''' <summary>Writes text to folder\name.</summary>
     Public Sub Put(ByVal folder As String, ByVal name As String, ByVal text As String)
