@@ -419,9 +419,10 @@ exep:
         FrmMain.Width = wid
     End Sub
     ''' <summary>
-    ''' Reads "/d &lt;folder&gt;", "/c &lt;plan&gt;" and "/p &lt;ip&gt;". The arguments after the program
-    ''' path are split on "/", so element 0 is what stands before the first option, and a "/" inside a value splits it. Options
-    ''' run in order, so /d must come before /c: /c searches the plan list that /d fills.
+    ''' Reads "/d &lt;folder&gt;", "/c &lt;plan&gt;" and "/p &lt;ip&gt;". The arguments after the
+    ''' program path are split on "/", so element 0 is what stands before the first option, and a "/"
+    ''' inside a value splits it. Options run in order, so /d must come before /c: /c searches the plan
+    ''' list that /d fills.
     ''' </summary>
     Public Sub GetCommandLine()
         Dim strCommandLine As String = Environment.CommandLine

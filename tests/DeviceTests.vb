@@ -89,22 +89,9 @@ Public Class DeviceTests
         Using unit As New Unit()
             OnUi(Sub()
                      Connect()
-                     Dim boxes() As TextBox = {Form.TxtMainCpuEepData0, Form.TxtMainCpuEepData1, Form.TxtMainCpuEepData2, Form.TxtMainCpuEepData3,
-                                               Form.TxtMainCpuEepData4, Form.TxtMainCpuEepData5, Form.TxtMainCpuEepData6, Form.TxtMainCpuEepData7}
-                     Form.TxtMainCpuEepAddress.Text = "01A0"
-                     Dim written() As String = {"12", "34", "56", "78", "9A", "BC", "DE", "F0"}
-                     For i = 0 To 7
-                         boxes(i).Text = written(i)
-                     Next
-                     modBtn.Btn_MainCpuEepWrite_Job()
-                     Assert.Equal("Write OK!!", Form.LblMainCpuEepResult.Text)
-
-                     For Each box In boxes
-                         box.Text = ""
-                     Next
-                     modBtn.Btn_MainCpuEepRead_Job()
-                     Assert.Equal("Read OK!!", Form.LblMainCpuEepResult.Text)
-                     Assert.Equal(written, boxes.Select(Function(b) b.Text).ToArray())
+                     WriteThenReadPage(Form.TxtMainCpuEepAddress, {Form.TxtMainCpuEepData0, Form.TxtMainCpuEepData1, Form.TxtMainCpuEepData2, Form.TxtMainCpuEepData3,
+                                       Form.TxtMainCpuEepData4, Form.TxtMainCpuEepData5, Form.TxtMainCpuEepData6, Form.TxtMainCpuEepData7},
+                                       Form.LblMainCpuEepResult, AddressOf modBtn.Btn_MainCpuEepWrite_Job, AddressOf modBtn.Btn_MainCpuEepRead_Job)
 
                      Form.TxtMainCpuEepAddress.Text = "01A8"
                      modBtn.Btn_MainCpuEepRead_Job()
@@ -123,22 +110,9 @@ Public Class DeviceTests
         Using unit As New Unit()
             OnUi(Sub()
                      Connect()
-                     Dim boxes() As TextBox = {Form.TxtRmEepData0, Form.TxtRmEepData1, Form.TxtRmEepData2, Form.TxtRmEepData3,
-                                               Form.TxtRmEepData4, Form.TxtRmEepData5, Form.TxtRmEepData6, Form.TxtRmEepData7}
-                     Form.TxtRmEepAddress.Text = "0040"
-                     Dim written() As String = {"01", "23", "45", "67", "89", "AB", "CD", "EF"}
-                     For i = 0 To 7
-                         boxes(i).Text = written(i)
-                     Next
-                     modBtn.Btn_RmEepWrite_Job()
-                     Assert.Equal("Write OK!!", Form.LblRmEepResult.Text)
-
-                     For Each box In boxes
-                         box.Text = ""
-                     Next
-                     modBtn.Btn_RmEepRead_Job()
-                     Assert.Equal("Read OK!!", Form.LblRmEepResult.Text)
-                     Assert.Equal(written, boxes.Select(Function(b) b.Text).ToArray())
+                     WriteThenReadPage(Form.TxtRmEepAddress, {Form.TxtRmEepData0, Form.TxtRmEepData1, Form.TxtRmEepData2, Form.TxtRmEepData3,
+                                       Form.TxtRmEepData4, Form.TxtRmEepData5, Form.TxtRmEepData6, Form.TxtRmEepData7},
+                                       Form.LblRmEepResult, AddressOf modBtn.Btn_RmEepWrite_Job, AddressOf modBtn.Btn_RmEepRead_Job)
 
                      Form.TxtRmEepData3.Text = "G1"
                      modBtn.Btn_RmEepWrite_Job()
@@ -146,6 +120,24 @@ Public Class DeviceTests
                  End Sub)
             Assert.Equal(1, unit.Count("request 2 4"))
         End Using
+    End Sub
+
+    ''' <summary>Types an address and eight bytes, writes them, clears the boxes and reads them back.</summary>
+    Private Sub WriteThenReadPage(ByVal address As TextBox, ByVal boxes() As TextBox, ByVal result As Label, ByVal write As Action, ByVal read As Action)
+        address.Text = "01A0"
+        Dim written() As String = {"12", "34", "56", "78", "9A", "BC", "DE", "F0"}
+        For i = 0 To 7
+            boxes(i).Text = written(i)
+        Next
+        write()
+        Assert.Equal("Write OK!!", result.Text)
+
+        For Each box In boxes
+            box.Text = ""
+        Next
+        read()
+        Assert.Equal("Read OK!!", result.Text)
+        Assert.Equal(written, boxes.Select(Function(b) b.Text).ToArray())
     End Sub
 
     <Fact>
