@@ -12,11 +12,10 @@ Imports LanreRix.modKey
 Public Class FrmMain
 #Region "FormLoad"
     ''' <summary>
-    ''' Closing the window by any route ends here, so the same exit job runs as for the Exit button.
-    ''' A second instance that is closed during Load also reaches this point without any of the Init
-    ''' steps having run.
+    ''' Closing the window by any route ends here, while the form and its timer are still alive, so
+    ''' the same exit job runs as for the Exit button.
     ''' </summary>
-    Private Sub FrmMain_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+    Private Sub FrmMain_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.FormClosed
         Btn_Exit_Job()
     End Sub
 
