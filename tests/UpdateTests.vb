@@ -71,6 +71,56 @@ Public Class UpdateTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub UpdateLoopRepeatsTheMainCpuUntilUnticked()
+        Dim folder As String = R03DPackage()
+        Using unit As New Unit()
+            OnUi(Sub()
+                     ' Unticks LOOP while the second pass runs, as a click during it does.
+                     Dim untick As New Timer With {.Interval = 500}
+                     AddHandler untick.Tick, Sub() If Form.TxtLoopNum.Text = "2" Then Form.ChkUpdateLoop.Checked = False
+                     modDefine.GuiType = modDefine.GUI_TYPE_SERVICE
+                     modDefine.DebugUpdateTest = True
+                     Try
+                         modBtn.InitBtn()
+                         OpenFolder(folder)
+                         Form.MaskedTxtIP.Text = "127.000.000.001"
+                         Tick(True, True, True, True)
+                         Form.ChkUpdateLoop.Checked = True
+                         untick.Start()
+                         Form.BtnUpdate.PerformClick()
+                         Assert.Equal("3", Form.TxtLoopNum.Text)
+                         Assert.Empty(Messages)
+                     Finally
+                         untick.Dispose()
+                         modDefine.GuiType = modDefine.GUI_TYPE_NORMAL
+                         modDefine.DebugUpdateTest = False
+                         modBtn.InitBtn()
+                     End Try
+                 End Sub)
+            Assert.Equal(2, unit.Count("request 5 5"))
+            Assert.Equal(0, unit.Count("request 3 6") + unit.Count("request 1 ") + unit.Count("request 2 "))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ChannelPlanBelowItsWindowFailsWithoutReboot()
+        Dim folder As String = R03DPackage()
+        Put(folder, "Channel_Plan_YY_[0].hex", IntelHex(4, 0, &H500, PlanYY))
+        Using unit As New Unit()
+            OnUi(Sub()
+                     OpenFolder(folder)
+                     Connect()
+                     Form.CmbbxChPlan.SelectedIndex = Form.CmbbxChPlan.Items.IndexOf("YY")
+                     Tick(False, True, False, False)
+                     modBtn.Btn_Update_Job()
+                     Assert.Equal({"Failed in updating channel plan."}, Messages)
+                 End Sub)
+            Assert.Equal(1, unit.Count("request 5 6"))
+            Assert.Equal(0, unit.Count("request 5 5"))
+        End Using
+    End Sub
+
     Private Delegate Function PageRead(ByRef page As modDefine.T_DATA) As Boolean
 
     Private Function Read(ByVal command As PageRead, ByVal address As Long, ByVal size As Integer) As Byte()
