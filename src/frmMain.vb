@@ -13,9 +13,11 @@ Public Class FrmMain
 #Region "FormLoad"
     ''' <summary>
     ''' Closing the window by any route ends here, while the form and its timer are still alive, so
-    ''' the same exit job runs as for the Exit button.
+    ''' the same exit job runs as for the Exit button. It detaches itself first, because the job's
+    ''' FrmMain.Close() raises FormClosed again on .NET Framework.
     ''' </summary>
     Private Sub FrmMain_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.FormClosed
+        RemoveHandler MyBase.FormClosed, AddressOf FrmMain_Disposed
         Btn_Exit_Job()
     End Sub
 
