@@ -39,6 +39,7 @@ Public Class StartTests
                 started.Kill()
                 started.WaitForExit(10000)
             Next
+            File.Delete(runtime)
         End Try
     End Sub
 End Class
