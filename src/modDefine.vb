@@ -433,7 +433,7 @@ Module modDefine
                 TargetInfo.strTarget = STR_TARGET_ZALMENEX_R02DN
                 TargetInfo.strVersion = STR_VERSION
                 TargetInfo.strMainCpu = STR_ZALMENEX_R02DN_MAIN_CPU
-                TargetInfo.strRmCpu = STR_ZALMENEX_R01D_RM_CPU  'STR_ZALMENEX_R01D_MAIN_CPU ->changed ZALMENEX-R01D to ZALMENEX-R02D
+                TargetInfo.strRmCpu = STR_ZALMENEX_R02DN_RM_CPU  'STR_ZALMENEX_R01D_MAIN_CPU ->changed ZALMENEX-R01D to ZALMENEX-R02D
 
                 TargetInfo.strFpga = STR_ZALMENEX_R02DN_FPGA
                 TargetInfo.intFileNum = ZALMENEX_R01D_FILE_NUM
@@ -443,7 +443,7 @@ Module modDefine
                 TargetInfo.strTarget = STR_TARGET_ZALMENEX_R03D
                 TargetInfo.strVersion = STR_VERSION
                 TargetInfo.strMainCpu = STR_ZALMENEX_R03D_MAIN_CPU
-                TargetInfo.strRmCpu = STR_ZALMENEX_R01D_RM_CPU    'STR_ZALMENEX_R01D_MAIN_CPU ->changed ZALMENEX-R01D to ZALMENEX-R02D
+                TargetInfo.strRmCpu = STR_ZALMENEX_R03D_RM_CPU    'STR_ZALMENEX_R01D_MAIN_CPU ->changed ZALMENEX-R01D to ZALMENEX-R02D
                 TargetInfo.strFpga = STR_ZALMENEX_R03D_FPGA1
                 TargetInfo.strFpga2 = STR_ZALMENEX_R03D_FPGA2
                 TargetInfo.intFileNum = ZALMENEX_R03D_FILE_NUM

@@ -47,6 +47,10 @@ Module modEthernet
         ip_address = System.Net.IPAddress.Parse(strIP)
         intPortNo = FrmMain.MaskedTxtPortNo.Text
 
+        ' A client from an earlier or failed connect is closed before it is replaced.
+        If objTcpClient IsNot Nothing Then
+            objTcpClient.Close()
+        End If
         objTcpClient = New TcpClient
 
         Do
@@ -162,15 +166,22 @@ ERROR_STATUS:
                     Do
                         Select Case q
                             Case 0 'for read only header
-                                readSize = .Read(pRcvData, 0, GET_RCV_SIZE)
+                                ' The header may take several Reads too, each one after the bytes
+                                ' already received. A Read of 0 means the target closed.
+                                readSize = .Read(pRcvData, totalReadSize, GET_RCV_SIZE - totalReadSize)
+                                If (readSize = 0) Then
+                                    Return (False)
+                                End If
+                                totalReadSize = totalReadSize + readSize
 
-                                If (readSize = GET_RCV_SIZE) Then
+                                If (totalReadSize = GET_RCV_SIZE) Then
                                     ' Example: a header of 01 00 00 10 means a 16-byte payload, so
                                     ' pRcvSize becomes 20.
                                     dataSize = (pRcvData(2) * 256) + pRcvData(3)
                                     If (GET_RCV_SIZE + dataSize) > pRcvData.Length Then
                                         Return (False)
                                     End If
+                                    totalReadSize = 0
                                     q = 1
                                 End If
 
@@ -184,6 +195,10 @@ ERROR_STATUS:
                                 If (totalReadSize = dataSize) Then
                                     pRcvSize = (GET_RCV_SIZE + dataSize)
                                     Exit Do
+                                End If
+                                ' The target closed before the whole payload came.
+                                If (readSize = 0) Then
+                                    Return (False)
                                 End If
                         End Select
                     Loop

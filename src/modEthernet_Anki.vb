@@ -53,14 +53,18 @@ Module modEthernet_Anki
         strIP = TrimStrIp(FrmMain.MaskedTxtIP.Text)
 
 
-        ip_address = System.Net.IPAddress.Parse(strIP)
 
 
 
+        ' A client from an earlier or failed connect is closed before it is replaced.
+        If objTcpClient_Anki IsNot Nothing Then
+            objTcpClient_Anki.Close()
+        End If
         objTcpClient_Anki = New TcpClient
         With objTcpClient_Anki
 
             Try
+                ip_address = System.Net.IPAddress.Parse(strIP)
 
                 .Connect(ip_address, intPortNo)
 
@@ -116,9 +120,10 @@ Module modEthernet_Anki
     '///////////////////////////////////////////////////////////////////////////////////
     Public Function TcpSendPacket_Anki(ByVal sndData() As Byte, ByVal sndSize As Integer, ByRef pRcvData() As Byte, ByRef pRcvSize As Integer) As Boolean
         ' Bytes are read only while DataAvailable is true, so Read is never called on an empty
-        ' stream. No timeout is set on this client.
+        ' stream. A reply that has not fully come TCP_RCV_TIMEOUT ms after the send gives False.
         Dim readSize, dataSize, totalReadSize As Integer
         Dim q As Integer = 0
+        Dim limit As Date
         totalReadSize = 0
 
         With objTcpClient_Anki
@@ -128,15 +133,19 @@ Module modEthernet_Anki
 
                 With objNetStream_Anki
                     .Write(sndData, 0, sndSize)
+                    limit = Now.AddMilliseconds(TCP_RCV_TIMEOUT)
 
                     Do
                         If (.DataAvailable) Then
 
                             Select Case q
                                 Case 0 'for read only header
-                                    readSize = .Read(pRcvData, 0, GET_RCV_SIZE_ANKI)
+                                    ' A header split over segments is put together after the
+                                    ' bytes already received.
+                                    readSize = .Read(pRcvData, totalReadSize, GET_RCV_SIZE_ANKI - totalReadSize)
+                                    totalReadSize = totalReadSize + readSize
 
-                                    If (readSize = GET_RCV_SIZE_ANKI) Then
+                                    If (totalReadSize = GET_RCV_SIZE_ANKI) Then
                                         ' Example: bytes 5 and 6 of 00 20 give 32 + 2 = 34 bytes
                                         ' after the header, 41 in all.
                                         dataSize = ((pRcvData(5) * 256) + pRcvData(6)) + 2    'live
@@ -145,6 +154,7 @@ Module modEthernet_Anki
                                             Return (False)
                                         End If
 
+                                        totalReadSize = 0
                                         q = 1
                                     End If
 
@@ -157,6 +167,8 @@ Module modEthernet_Anki
                                         Exit Do
                                     End If
                             End Select
+                        ElseIf (Now > limit) Then
+                            Return (False)
                         End If
 
                     Loop
@@ -314,15 +326,21 @@ Module modEthernet_Anki
         Dim u As UdpClient = CType(AR.AsyncState, UDPState).u
         Dim e As IPEndPoint = CType(AR.AsyncState, UDPState).e
         Dim ipaadd As IPAddress
-        ' EndReceive replaces e with the sender's endpoint.
-        Dim bytes() As Byte = u.EndReceive(AR, e)
+        Dim bytes() As Byte
         Dim lastIndex As Integer
+        ' EndReceive replaces e with the sender's endpoint. It throws when the wait closed the
+        ' client before any reply came, and then there is nothing to keep.
+        Try
+            bytes = u.EndReceive(AR, e)
+        Catch ex As Exception
+            Exit Sub
+        End Try
         ipaadd = e.Address
         ' A datagram shorter than the header is dropped, and UdpRcvState keeps its wait value.
         If (bytes Is Nothing) OrElse (bytes.Length < GET_RCV_SIZE_ANKI) Then
             Exit Sub
         End If
-        UdpRcvSize = (256 * 5) + bytes(6) + 2 + 7 'rev use anki 
+        UdpRcvSize = (256 * bytes(5)) + bytes(6) + 2 + 7 'rev use anki 
         ' Copies up to the shorter of the two arrays. Extra received bytes are dropped.
         lastIndex = Math.Min(UBound(bytes), UBound(UdpRcvData))
         For c = 0 To lastIndex

@@ -1,8 +1,8 @@
 Option Explicit On
 Module modMsg
 	''' <summary>
-	''' Shows the box for code intMsg and returns True, or False if building or showing it raised an
-	''' error.
+	''' Shows the box for code intMsg and returns True, or False if the user cancelled it or building or
+	''' showing it raised an error.
 	''' </summary>
 	Function SubMsg(ByVal intMsg As Integer) As Boolean
 		Dim strMsg, strTitle As String
@@ -117,7 +117,10 @@ Module modMsg
 				intStyle = MsgBoxStyle.Exclamation
 		End Select
 		' The call waits until the user closes the box.
-		MsgBox(strMsg, intStyle, strTitle)
+		If MsgBox(strMsg, intStyle, strTitle) = MsgBoxResult.Cancel Then
+			SubMsg = False
+			Exit Function
+		End If
 
 		SubMsg = True
 		Exit Function

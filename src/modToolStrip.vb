@@ -201,7 +201,11 @@ ERR_END:
                     lngMsg = 140
                 Else
                     ''コマンド送信処理
-                    If CmdMainCpuBootVersionInfo(bytData) = False Then GoTo ERR1
+                    If CmdMainCpuBootVersionInfo(bytData) = False Then
+                        ''通信切断
+                        DisconnectTarget()
+                        GoTo ERR1
+                    End If
                     ''文字列に変換
                     For cnt = 0 To 15
                         ' Converts the first 16 of the 17 bytes to characters, one Chr per byte.

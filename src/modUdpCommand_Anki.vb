@@ -128,6 +128,10 @@ Module modUdpCommand_Anki
                         bRtn = True
                         GoTo ERR_END
 
+                    Else
+                        ' Any other reply, NAK among them, fails the command.
+                        bRtn = False
+                        GoTo ERR_END
                     End If
 
                 End Select
@@ -141,6 +145,8 @@ Module modUdpCommand_Anki
         CmdUdpDetectDevice = bRtn
         ' The buffer is cleared on every exit, whether the command succeeded or failed.
         clearUdpRcvBuff()
+        ' The client is closed on every exit too, and one still waiting for a reply stops waiting.
+        S.u.Close()
         Exit Function
     ERR1:
         ' Any runtime error during send or copy returns False.
@@ -225,6 +231,10 @@ Module modUdpCommand_Anki
                         bRtn = True
                         GoTo ERR_END
 
+                    Else
+                        ' Any other reply, NAK among them, fails the command.
+                        bRtn = False
+                        GoTo ERR_END
                     End If
 
                 End Select
@@ -237,6 +247,8 @@ Module modUdpCommand_Anki
     ERR_END:
         CmdUdpConnectionRequest = bRtn
         clearUdpRcvBuff()
+        ' The client is closed on every exit too, and one still waiting for a reply stops waiting.
+        S.u.Close()
         Exit Function
     ERR1:
         CmdUdpConnectionRequest = False

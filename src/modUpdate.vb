@@ -622,9 +622,9 @@ JumpUpdate_ChPlan:
                 ptData(UBound(ptData)).data(lSpace) = CType(iFileData(lSpace), Byte)
                 iFileData(lSpace) = &HFF
             Next
-            ' When the data ended above &HFFF, the page just flushed here is removed from the
-            ' list.
-            If uFileAddrLow > &HFFF Then
+            ' When the data ended above &HFFF on a page boundary, the empty page just flushed here
+            ' is removed from the list.
+            If uFileAddrLow > &HFFF And uFileIndex = 0 Then
                 ReDim Preserve ptData(UBound(ptData) - 1)
                 ReDim Preserve ptData(UBound(ptData)).data(tMax)
             End If
@@ -651,7 +651,7 @@ JumpMakeChPlanData:
             If CmdTestWriteRxEepromPage(tWriteData(i)) = False Then
                 Return False
             End If
-            SetProgressBarValue(CInt(i / UBound(tWriteData) * 100))
+            SetProgressBarValue(CInt(i / Math.Max(UBound(tWriteData), 1) * 100))
         Next
 
         Return True
@@ -674,7 +674,7 @@ JumpWriteChPlan:
             If CmdTestReadRxEepromPage(ptReadData(i)) = False Then
                 Return False
             End If
-            SetProgressBarValue(CInt(i / UBound(ptReadData) * 100))
+            SetProgressBarValue(CInt(i / Math.Max(UBound(ptReadData), 1) * 100))
         Next
 
         Return True
@@ -1152,7 +1152,7 @@ JumpReadMainCPU:
                 If tWriteData(i).data(j) <> tReadData(i).data(j) Then
                     Return False
                 End If
-                SetProgressBarValue(CInt(i / UBound(tWriteData) * 100))
+                SetProgressBarValue(CInt(i / Math.Max(UBound(tWriteData), 1) * 100))
             Next
         Next
 

@@ -1,3 +1,6 @@
+Imports System.Net
+Imports System.Net.Sockets
+
 ''' <summary>The jobs that talk to the unit, each against the stand-in.</summary>
 Public Class DeviceTests
     <Fact>
@@ -35,6 +38,53 @@ Public Class DeviceTests
                      Assert.Equal({"ZALMENEX-R03D Boot Loader" & vbCrLf & vbCrLf & "Version: 1.00" & vbCrLf & vbCrLf & "Date: 180117A" & vbCrLf & vbCrLf & "Kind: RX" & vbCrLf & vbCrLf}, Messages)
                  End Sub)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub BootVersionOnTheServiceGuiDisconnectsWhenTheCommandFails()
+        Peer.Serve(50005, Sub(stream)
+                              ' The target check gets the boot loader text, the version command a NAK.
+                              Dim ask() As Byte = Request(stream)
+                              Dim reply() As Byte = BootVersionReply(ask)
+                              stream.Write(reply, 0, reply.Length)
+                              ask = Request(stream)
+                              stream.Write({CByte(1), ask(1), CByte(0), CByte(3), CByte(5), CByte(7), CByte(&H4E)}, 0, 7)
+                              Request(stream)
+                          End Sub)
+        OnUi(Sub()
+                 modDefine.GuiType = modDefine.GUI_TYPE_SERVICE
+                 Try
+                     Form.MaskedTxtIP.Text = "127.000.000.001"
+                     modToolStrip.Tl_Boot_Version_Job()
+                     Assert.Equal({"Unnabled to connect to the target"}, Messages)
+                     Assert.False(modEthernet.IsConnect())
+                 Finally
+                     modDefine.GuiType = modDefine.GUI_TYPE_NORMAL
+                     If Form.BtnConnect.Text = "Disconnect" Then modEthernet.DisconnectTarget()
+                 End Try
+             End Sub)
+    End Sub
+
+    ''' <summary>A reply whose header comes in two pieces, then one that the unit cuts short by closing.</summary>
+    <Fact>
+    Public Sub RepliesInPiecesOrCutShort()
+        Peer.Serve(50005, Sub(stream)
+                              Dim reply() As Byte = BootVersionReply(Request(stream))
+                              stream.Write(reply, 0, 2)
+                              Threading.Thread.Sleep(300)
+                              stream.Write(reply, 2, reply.Length - 2)
+                              reply = BootVersionReply(Request(stream))
+                              stream.Write(reply, 0, 9)
+                          End Sub)
+        OnUi(Sub()
+                 Form.MaskedTxtIP.Text = "127.000.000.001"
+                 Assert.True(modEthernet.ConnectTarget())
+             End Sub)
+        Dim bootVer(16) As Byte
+        Assert.True(Within(15, Function() modCommand.CmdMainCpuBootVersionInfo(bootVer)))
+        Assert.Equal("1.00180117ARX   ", Text.Encoding.ASCII.GetString(bootVer, 0, 16))
+        Assert.False(Within(15, Function() modCommand.CmdMainCpuBootVersionInfo(bootVer)))
+        OnUi(Sub() modEthernet.DisconnectTarget())
     End Sub
 
     <Fact>
@@ -173,6 +223,8 @@ Public Class DeviceTests
                          Form.TxtSerialNo.Text = "123456"
                          modBtn.Btn_Write_SerialNo_Job()
                          Assert.Equal({"Writing serial number is successfull."}, Messages)
+                         Assert.Equal(17, modUdpCommand_Anki.UdpRcvSize)
+                         Assert.Null(modEthernet_Anki.S.u.Client)
                          Assert.True(Form.BtnWriteSerialNo.Enabled)
                          Assert.False(Form.MaskedTxtIP.ReadOnly)
                      Finally
@@ -181,6 +233,42 @@ Public Class DeviceTests
                  End Sub)
             Assert.Equal(1, unit.Count("udp 11"))
             Assert.Equal(1, unit.Count("serial 123456"))
+        End Using
+        ' With no unit to answer, the wait for the reply ends and closes its socket.
+        OnUi(Sub()
+                 modBtn.Btn_Write_SerialNo_Job()
+                 Assert.Equal({"ZALMENEX-R01D is not found." & vbCrLf & "Please check IP Address."}, Messages)
+                 Assert.Null(modEthernet_Anki.S.u.Client)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SerialNoCommandsGetNoAnswerOrANak()
+        ' The serial port takes the request and never answers.
+        Peer.Serve(51000, Sub(stream) Request(stream))
+        OnUi(Sub()
+                 Form.MaskedTxtIP.Text = "127.000.000.001"
+                 Assert.True(modEthernet_Anki.ConnectTarget_Anki())
+             End Sub)
+        Assert.False(Within(20, Function() modTcpCommand_Anki.CmdTcpSerialNumberSetting(modDefine.PACKET_READ, New Byte(3) {})))
+        OnUi(Sub() modEthernet_Anki.DisconnectTarget_Anki())
+
+        Using udp As New UdpClient(New IPEndPoint(IPAddress.Loopback, 51010))
+            Dim nak As New Threading.Thread(Sub()
+                                                Try
+                                                    Dim sender As New IPEndPoint(IPAddress.Any, 0)
+                                                    Dim ask() As Byte = udp.Receive(sender)
+                                                    udp.Send({CByte(1), ask(1), CByte(0), CByte(&H4E), ask(4), CByte(0), CByte(0), CByte(&HAA), CByte(&HAA)}, 9, sender)
+                                                Catch ex As Exception
+                                                End Try
+                                            End Sub)
+            nak.IsBackground = True
+            nak.Start()
+            ' On a thread of its own the form is another one, so its IP box is set there too.
+            Assert.False(Within(10, Function()
+                                               Form.MaskedTxtIP.Text = "127.000.000.001"
+                                               Return modUdpCommand_Anki.CmdUdpConnectionRequest(1, New Byte(7) {})
+                                           End Function))
         End Using
     End Sub
 End Class

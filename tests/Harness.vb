@@ -1,4 +1,6 @@
 Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
 Imports System.Runtime.ExceptionServices
 Imports System.Threading
 
@@ -115,6 +117,51 @@ Public Class Unit
     End Sub
 End Class
 
+''' <summary>
+''' A unit that misbehaves: accepts one connection on 127.0.0.1:port and hands its stream to serve,
+''' on a thread of its own.
+''' </summary>
+Module Peer
+    Public Sub Serve(ByVal port As Integer, ByVal serve As Action(Of NetworkStream))
+        Dim listener As New TcpListener(IPAddress.Loopback, port)
+        listener.Start()
+        Dim worker As New Thread(Sub()
+                                     Using client As TcpClient = listener.AcceptTcpClient()
+                                         listener.Stop()
+                                         Try
+                                             serve(client.GetStream())
+                                         Catch ex As Exception
+                                             ' the program closed the connection
+                                         End Try
+                                     End Using
+                                 End Sub)
+        worker.IsBackground = True
+        worker.Start()
+    End Sub
+
+    ''' <summary>Reads a main-port request, its 4-byte header and the body that the header counts.</summary>
+    Public Function Request(ByVal stream As NetworkStream) As Byte()
+        Dim reader As New BinaryReader(stream)
+        Dim head() As Byte = reader.ReadBytes(4)
+        Return head.Concat(reader.ReadBytes(head(2) * 256 + head(3))).ToArray()
+    End Function
+
+    ''' <summary>The reply to the boot version command: ACK and the boot loader text.</summary>
+    Public Function BootVersionReply(ByVal request() As Byte) As Byte()
+        Return {CByte(1), request(1), CByte(0), CByte(19), CByte(5), CByte(7), CByte(&H41)}.Concat(Text.Encoding.ASCII.GetBytes("1.00180117ARX   ")).ToArray()
+    End Function
+
+    ''' <summary>Runs body on a thread of its own: its result, or Nothing when it hangs past seconds.</summary>
+    Public Function Within(ByVal seconds As Integer, ByVal body As Func(Of Boolean)) As Boolean?
+        Dim result As Boolean? = Nothing
+        Dim worker As New Thread(Sub() result = body())
+        worker.IsBackground = True
+        worker.Start()
+        worker.Join(seconds * 1000)
+        Return result
+    End Function
+End Module
+
 ''' <summary>Helpers that drive the form as a user does, and write firmware packages.</summary>
 Module Drive
     ''' <summary>Points the IP box at the stand-in and presses Connect.</summary>
@@ -176,7 +223,7 @@ Module Drive
     Public Function R03DPackage(Optional ByVal version As Integer = 0) As String
         Dim folder As String = NewFolder()
         Put(folder, "fw_ZALMENEX-R03D_CPU_2." & version & ".hex", IntelHex(4, 2, 0, MainCpuImage))
-        Put(folder, "fw_ZALMENEX-R01D_RM_1." & version & ".hex", IntelHex(2, 0, 0, RmImage))
+        Put(folder, "fw_ZALMENEX-R02DN_RM_1." & version & ".hex", IntelHex(2, 0, 0, RmImage))
         Put(folder, "fw_ZALMENEX-R03D_FPGA1_2." & version & ".hex", IntelHex(4, 0, 0, Fpga1Image))
         Put(folder, "fw_ZALMENEX-R03D_FPGA2_2." & version & ".hex", IntelHex(4, 0, 0, Fpga2Image))
         Put(folder, "Channel_Plan_XX_[" & version & "].hex", IntelHex(4, 0, &H600, PlanXX))

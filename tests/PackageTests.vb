@@ -11,7 +11,7 @@ Public Class PackageTests
                      Dim found As New modDefine.T_FILE_PATH
                      Assert.True(modSub.CheckPackage(folder, found))
                      Assert.EndsWith("\fw_ZALMENEX-R03D_CPU_2." & version & ".hex", found.mainCpu)
-                     Assert.EndsWith("\fw_ZALMENEX-R01D_RM_1." & version & ".hex", found.rmCpu)
+                     Assert.EndsWith("\fw_ZALMENEX-R02DN_RM_1." & version & ".hex", found.rmCpu)
                      Assert.EndsWith("\fw_ZALMENEX-R03D_FPGA1_2." & version & ".hex", found.fpga)
                      Assert.EndsWith("\fw_ZALMENEX-R03D_FPGA2_2." & version & ".hex", found.fpga2)
                      Assert.Equal({"XX", "YY"}, Form.CmbbxChPlan.Items.Cast(Of String).OrderBy(Function(p) p))
@@ -44,6 +44,15 @@ Public Class PackageTests
                      Put(r01d, "Channel_Plan_JB_1.hex", "")
                      Assert.True(modSub.CheckPackage(r01d, New modDefine.T_FILE_PATH))
                      Assert.Equal({"JB"}, Form.CmbbxChPlan.Items.Cast(Of String))
+
+                     ' R02DN: its own RM CPU name.
+                     modDefine.Target = modDefine.TARGET_ZALMENEX_R02DN
+                     modDefine.InitDefine()
+                     Dim r02dn As String = NewFolder()
+                     For Each name In {"fw_ZALMENEX-R02DN_CPU_2.13.hex", "fw_ZALMENEX-R02DN_RM_1.06.hex", "fw_ZALMENEX-R02DN_FPGA_2.13.hex", "Channel_Plan_JP_[1].hex"}
+                         Put(r02dn, name, "")
+                     Next
+                     Assert.True(modSub.CheckPackage(r02dn, New modDefine.T_FILE_PATH))
 
                      ' RMU-01: exactly its two files.
                      modDefine.Target = modDefine.TARGET_RMU_01

@@ -18,6 +18,11 @@ Public Class StartTests
              End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ChannelPlanQuestionCancelledIsNotAYes()
+        OnUi(Sub() Assert.False(modMsg.SubMsg(7)))
+    End Sub
+
     ''' <summary>
     ''' Two starts under a copy of the runtime named LanreRix, so that both processes carry the
     ''' program's name as on Windows: the second closes itself in Load, the first stays open.

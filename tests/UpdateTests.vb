@@ -5,6 +5,8 @@ Public Class UpdateTests
     <Fact>
     Public Sub R03DUpdateWritesEveryPart()
         Dim folder As String = R03DPackage()
+        ' A plan above &HFFF that ends in a part-filled page.
+        Put(folder, "Channel_Plan_YY_[0].hex", IntelHex(4, 0, &H1000, PlanYY.Take(48).ToArray()))
         Using unit As New Unit()
             OnUi(Sub()
                      OpenFolder(folder)
@@ -21,7 +23,8 @@ Public Class UpdateTests
                      Assert.True(modEthernet.ConnectTarget())
                      Assert.Equal(MainCpuImage.Take(1024), Read(AddressOf modCommand.CmdMainCpuFlashPageRead, &H20000, 1024))
                      Assert.Equal(RmImage.Take(256), Read(AddressOf modCommand.CmdRmFlashPageRead, 0, 256))
-                     Assert.Equal(PlanYY.Take(32), Read(AddressOf modCommand.CmdTestReadRxEepromPage, &H600, 32))
+                     Assert.Equal(PlanYY.Take(32), Read(AddressOf modCommand.CmdTestReadRxEepromPage, &H1000, 32))
+                     Assert.Equal(PlanYY.Skip(32).Take(16).Concat(Enumerable.Repeat(CByte(&HFF), 16)), Read(AddressOf modCommand.CmdTestReadRxEepromPage, &H1020, 32))
                      For Each flash In {CByte(1), CByte(2)}
                          Assert.True(modCommand.CmdMainCpuSelectCfgFlash(flash))
                          Dim image() As Byte = If(flash = 1, Fpga1Image, Fpga2Image)
