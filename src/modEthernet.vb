@@ -167,11 +167,8 @@ ERROR_STATUS:
                         Select Case q
                             Case 0 'for read only header
                                 ' The header may take several Reads too, each one after the bytes
-                                ' already received. A Read of 0 means the target closed.
+                                ' already received.
                                 readSize = .Read(pRcvData, totalReadSize, GET_RCV_SIZE - totalReadSize)
-                                If (readSize = 0) Then
-                                    Return (False)
-                                End If
                                 totalReadSize = totalReadSize + readSize
 
                                 If (totalReadSize = GET_RCV_SIZE) Then
@@ -196,11 +193,11 @@ ERROR_STATUS:
                                     pRcvSize = (GET_RCV_SIZE + dataSize)
                                     Exit Do
                                 End If
-                                ' The target closed before the whole payload came.
-                                If (readSize = 0) Then
-                                    Return (False)
-                                End If
                         End Select
+                        ' A Read of 0 means the target closed before the whole reply came.
+                        If (readSize = 0) Then
+                            Return (False)
+                        End If
                     Loop
                 End With
 
