@@ -16,8 +16,8 @@ Public Class FrmMain
     ''' the same exit job runs as for the Exit button. It detaches itself first, because the job's
     ''' FrmMain.Close() raises FormClosed again on .NET Framework.
     ''' </summary>
-    Private Sub FrmMain_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.FormClosed
-        RemoveHandler MyBase.FormClosed, AddressOf FrmMain_Disposed
+    Private Sub FrmMain_FormClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.FormClosed
+        RemoveHandler MyBase.FormClosed, AddressOf FrmMain_FormClosed
         Btn_Exit_Job()
     End Sub
 
