@@ -11,9 +11,9 @@ Module modBtn
         ' Both the explicit GoTo L1 jumps and any runtime error end up at L1. After a runtime
         ' error, err holds the last code set, or 0 if none was set.
         If Not CheckIPAddress(FrmMain.MaskedTxtIP.Text) Then
-            err = 128
+            err = MSG_ERR_IPADDRESS
         ElseIf Not CheckPortNo(FrmMain.MaskedTxtPortNo.Text) Then
-            err = 129
+            err = MSG_ERR_PORTNO
         Else
             buf = FrmMain.BtnConnect.Text
             ' The caption decides the action, so any text other than "Connect" or "Disconnect"
@@ -44,7 +44,7 @@ Module modBtn
                         ControlTlBootVersion(False)
                         ControlTlAplVersion(False)
                         ControlTlEnabled(False, False)
-                        err = 132 ' connection error
+                        err = MSG_ERR_CONNECT ' connection error
                         GoTo L1
                     End If
 
@@ -63,7 +63,7 @@ Module modBtn
                         ControlTlBootVersion(False)
                         ControlTlAplVersion(False)
                         ControlTlEnabled(False, False)
-                        err = 133 'Disconnection error
+                        err = MSG_ERR_DISCONNECT 'Disconnection error
                         GoTo L1
                     End If
                 Case Else
@@ -90,16 +90,16 @@ L1:
         ' チェック
         If GuiType = 1 Then
             If Not CheckIPAddress(FrmMain.MaskedTxtIP.Text) Then
-                err = 128
+                err = MSG_ERR_IPADDRESS
                 GoTo L0
             ElseIf Not CheckPortNo(FrmMain.MaskedTxtPortNo.Text) Then
-                err = 129
+                err = MSG_ERR_PORTNO
                 GoTo L0
             End If
         End If
 
         If Not CheckFilePath(FrmMain.LblReadPath.Text) Then
-            err = 386
+            err = MSG_WARNING_FILEPATH
             GoTo L0
         End If
 
@@ -111,7 +111,7 @@ L1:
                 ' further down is not called for that target.
                 If Not CheckPackage(FrmMain.LblReadPath.Text, readFilePath) Then
                     ' not file
-                    err = 387
+                    err = MSG_WARNING_PACKAGE
                     GoTo L0
                 End If
             Case Else
@@ -122,7 +122,7 @@ L1:
         ' after this test has passed.
         If Not IsAnyChecked() Then
             ' erro
-            err = 384
+            err = MSG_WARNING_NOCHECK
             GoTo L0
         Else
             ' コントロール
@@ -148,7 +148,7 @@ L1:
                     ControlVisibleProgressBar(False)
                     FrmMain.BtnWriteSerialNo.Enabled = True
                     FrmMain.TxtSerialNo.Enabled = True
-                    err = 132 ' connection error
+                    err = MSG_ERR_CONNECT ' connection error
                     GoTo L0
                 End If
             End If
@@ -191,16 +191,15 @@ L1:
             ControlTlBootVersion(True)
             ControlVisibleProgressBar(False)
             DisconnectTarget()
-            ' &H8C is 140, the same code Btn_Write_SerialNo_Job uses when its connection request
-            ' fails.
-            err = &H8C ' "Wrong product version information file error"
+            ' The same code Btn_Write_SerialNo_Job uses when its connection request fails.
+            err = MSG_ERR_TARGET ' "Wrong product version information file error"
             GoTo L0
         End If
 
         ' Every write below assumes the unit is in boot-loader mode. The order is boot entry, then
         ' main CPU, channel plan, FPGA, secondary CPU, then reboot.
         If Not BootEntryJob() Then
-            err = 134
+            err = MSG_ERR_BOOT_ENTER
             GoTo L2
         End If
 
@@ -209,7 +208,7 @@ L1:
         ' 259).
         If IsChecked(0) Then
             If Not Update_MainCPU(readFilePath.mainCpu) Then
-                err = &H100 ' update ERROR
+                err = MSG_ERR_UPDATE_MAIN_CPU ' update ERROR
                 GoTo L2
             End If
         End If
@@ -218,7 +217,7 @@ L1:
             Case TARGET_ZALMENEX_R01D, TARGET_ZALMENEX_R02D, TARGET_ZALMENEX_R02DN, TARGET_ZALMENEX_R03D
                 If IsChecked(1) Then
                     If Not Update_Ch_Plan(buf) Then
-                        err = &H101 'update error
+                        err = MSG_ERR_UPDATE_CH_PLAN 'update error
                         GoTo L2
                     End If
                 End If
@@ -229,7 +228,7 @@ L1:
             Case TARGET_ZALMENEX_R01D, TARGET_ZALMENEX_R02D, TARGET_ZALMENEX_R02DN
                 If IsChecked(2) Then
                     If Not Update_FPGA(readFilePath.fpga) Then
-                        err = &H102 'update error
+                        err = MSG_ERR_UPDATE_FPGA 'update error
                         GoTo L2
                     End If
                 End If
@@ -240,20 +239,20 @@ L1:
                 If IsChecked(2) Then
                     'config1
                     If Not Select_Config_Flash(1) Then
-                        err = &H102 ' update error
+                        err = MSG_ERR_UPDATE_FPGA ' update error
                         GoTo L2
                     End If
                     If Not Update_FPGA(readFilePath.fpga) Then
-                        err = &H102 'update error
+                        err = MSG_ERR_UPDATE_FPGA 'update error
                         GoTo L2
                     End If
                     'config2
                     If Not Select_Config_Flash(2) Then
-                        err = &H102 ' update error
+                        err = MSG_ERR_UPDATE_FPGA ' update error
                         GoTo L2
                     End If
                     If Not Update_FPGA(readFilePath.fpga2) Then
-                        err = &H102 'update error
+                        err = MSG_ERR_UPDATE_FPGA 'update error
                         GoTo L2
                     End If
                 End If
@@ -261,7 +260,7 @@ L1:
 
         If IsChecked(3) Then
             If Not Update_Rm_CPU(readFilePath.rmCpu) Then
-                err = &H103 'update error
+                err = MSG_ERR_UPDATE_RM_CPU 'update error
                 GoTo L2
             End If
         End If
@@ -269,7 +268,7 @@ L1:
         ' RebootJob leaves the connection closed, so the controls below are set for the
         ' disconnected state.
         If Not RebootJob() Then
-            err = 135
+            err = MSG_ERR_REBOOT
             GoTo L2
         End If
 
@@ -308,7 +307,7 @@ L1:
             Return
         End If
 
-        SubMsg(1) 'update complete
+        SubMsg(MSG_COMPLETE) 'update complete
         Return
 
 L0:
@@ -709,19 +708,19 @@ L0:
         ' チェック処理
         ' IPアドレスチェック
         If Not CheckIPAddress(FrmMain.MaskedTxtIP.Text) Then
-            errCode = 128
+            errCode = MSG_ERR_IPADDRESS
             GoTo L0
         End If
 
         ' ログインシーケンス
         If Not CmdUdpConnectionRequest(1, data) Then
-            errCode = 140
+            errCode = MSG_ERR_TARGET
             GoTo L0
         End If
 
         ' 接続処理
         If Not ConnectTarget_Anki() Then
-            errCode = 132
+            errCode = MSG_ERR_CONNECT
             GoTo L0
         End If
 
@@ -730,7 +729,7 @@ L0:
 
         ' シリアル設定
         If Not CmdTcpSerialNumberSetting(1, data) Then
-            errCode = 139
+            errCode = MSG_ERR_WRITE_SERIAL
             GoTo L0
         End If
 
@@ -739,7 +738,7 @@ L0:
         FrmMain.TxtSerialNo.Enabled = True
 
         ' シリアルNo設定完了表示
-        SubMsg(6)
+        SubMsg(MSG_COMPLETE_WRITE_SERIAL)
 
         Return
 

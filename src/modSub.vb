@@ -464,7 +464,7 @@ exep:
                             Call modSub.SetReadFilePath(m_strFilePath)
                         Else
                             Call modBtn.ControlEnabledBtn(True, False, True)
-                            Call modMsg.SubMsg(387)
+                            Call modMsg.SubMsg(modDefine.MSG_WARNING_PACKAGE)
                         End If
 
                     Case modDefine.TARGET_RMU_01

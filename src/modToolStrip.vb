@@ -141,7 +141,7 @@ Module modToolStrip
                     ControlEnabledBtn(True, False, True)
                     ' When no package is found, the middle button is disabled and message 387 is
                     ' shown.
-                    Call SubMsg(387)
+                    Call SubMsg(MSG_WARNING_PACKAGE)
                 End If
 
             Case 1
@@ -165,7 +165,7 @@ ERR_END:
     ''' <remarks>Module_ToolStripで記述</remarks>
     Public Sub Tl_Gui_Version_Job()
         ''メッセージ表示
-        SubMsg(0)
+        SubMsg(MSG_GUI_VERSION)
     End Sub
 #End Region
 
@@ -184,7 +184,7 @@ ERR_END:
         strTmp = ""
         ' The default message is 132, which covers an unconnected target and a failed command. It
         ' is replaced with 140 only when the target check fails.
-        lngMsg = 132
+        lngMsg = MSG_ERR_CONNECT
         ''エラートラップ設定
         On Error GoTo ERR1
 
@@ -198,7 +198,7 @@ ERR_END:
                     ''通信切断
                     DisconnectTarget()
                     ' After the disconnect, control falls through to ERR1 and shows message 140.
-                    lngMsg = 140
+                    lngMsg = MSG_ERR_TARGET
                 Else
                     ''コマンド送信処理
                     If CmdMainCpuBootVersionInfo(bytData) = False Then
@@ -217,12 +217,12 @@ ERR_END:
                     DisconnectTarget()
 
                     ''メッセージ表示
-                    SubMsg(4)
+                    SubMsg(MSG_BOOT_VERSION)
                     Exit Sub
                 End If
             Else
                 ''目的対象が接続されていない場合
-                lngMsg = 132
+                lngMsg = MSG_ERR_CONNECT
             End If
             ''Command Device制御の場合
         Else
@@ -236,7 +236,7 @@ ERR_END:
             ''格納
             TargetInfo.strBootVer = strTmp
             ''メッセージ表示
-            SubMsg(4)
+            SubMsg(MSG_BOOT_VERSION)
             Exit Sub
         End If
 
@@ -274,7 +274,7 @@ ERR1:
         ''格納
         TargetInfo.strAplVer = strTmp
         ''メッセージ表示
-        SubMsg(5)
+        SubMsg(MSG_APL_VERSION)
         Exit Sub
 
         '' エラー処理
@@ -298,7 +298,7 @@ ERR0:
         If BootEntryJob() = False Then
             ' A failed boot entry shows message 136. Success leaves through Exit Sub and never
             ' reaches ERR1.
-            lngMsg = 136
+            lngMsg = MSG_ERR_OTHER
         Else
             ''ブートエントリー完了
             ''ボタン有効化
@@ -348,7 +348,7 @@ ERR1:
         Dim lngMsg As Integer
 
         If RebootJob() = False Then
-            lngMsg = 135
+            lngMsg = MSG_ERR_REBOOT
         Else
             ''ブートエントリー完了
             ''ボタン有効化
