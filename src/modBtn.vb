@@ -32,7 +32,7 @@ Module modBtn
                         ControlEnabledSubBtn(True, True, True, True, True, True)
                         ControlTlBootVersion(True)
                         ControlTlAplVersion(True)
-                        If DispInfo = 0 Then
+                        If DispInfo = DISP_NORMAL Then
                             ControlTlEnabled(True, False)
                         Else
                             ControlTlEnabled(False, True)
@@ -88,7 +88,7 @@ L1:
         On Error GoTo L2
 
         ' チェック
-        If GuiType = 1 Then
+        If GuiType = GUI_TYPE_SERVICE Then
             If Not CheckIPAddress(FrmMain.MaskedTxtIP.Text) Then
                 err = MSG_ERR_IPADDRESS
                 GoTo L0
@@ -133,7 +133,7 @@ L1:
             ControlTlBootVersion(False)
             ControlTlAplVersion(False)
             ControlVisibleProgressBar(True)
-            If GuiType = 1 Then
+            If GuiType = GUI_TYPE_SERVICE Then
                 FrmMain.BtnWriteSerialNo.Enabled = False
                 FrmMain.TxtSerialNo.Enabled = False
                 ' A connect failure here restores every control itself before jumping, because L0
@@ -181,7 +181,7 @@ L1:
             ControlEnabledCheckBox(True, True, True, True, True, True)
             ControlEnabledComboBox(True)
             ControlEnabledSubBtn(True, True, True, True, True, True)
-            If GuiType = 1 Then
+            If GuiType = GUI_TYPE_SERVICE Then
                 ControlVisibleBtn(False, True, True)
                 FrmMain.BtnWriteSerialNo.Enabled = True
                 FrmMain.TxtSerialNo.Enabled = True
@@ -273,7 +273,7 @@ L1:
         End If
 
 
-        If GuiType = 0 Then
+        If GuiType = GUI_TYPE_NORMAL Then
             ControlVisibleBtn(True, True, True)
         Else
             ControlVisibleBtn(False, False, True)
@@ -291,7 +291,7 @@ L1:
         ControlVisibleProgressBar(False)
         PutProgressBarMsg("")
         ControlEnabledCheckBox(False, False, False, False, False, False)
-        If GuiType = 0 Then
+        If GuiType = GUI_TYPE_NORMAL Then
             ControlTlBootVersion(False)
         Else
             FrmMain.BtnWriteSerialNo.Enabled = True
@@ -300,8 +300,8 @@ L1:
         End If
         ControlTlAplVersion(False)
         ControlTlEnabled(False, False)
-        DispInfo = 0
-        ControlFormWidth(440)
+        DispInfo = DISP_NORMAL
+        ControlFormWidth(WIDTH_INIT)
 
         If DebugUpdateTest Then
             Return
@@ -314,7 +314,7 @@ L0:
         SubMsg(err)
         Return
 L2:
-        If GuiType = 0 Then
+        If GuiType = GUI_TYPE_NORMAL Then
             ControlVisibleBtn(True, True, True)
         Else
             FrmMain.BtnWriteSerialNo.Enabled = True
@@ -401,7 +401,7 @@ L1:
 
         If IsConnect() Then
             ' Tl_Return_Job is called only while connected and only when DispInfo is 1.
-            If (DispInfo = 1) Then
+            If (DispInfo = DISP_DEBUG) Then
                 Tl_Return_Job()
             End If
         End If
@@ -418,13 +418,13 @@ L1:
 
         ' With GuiType 1 the Connect button is hidden and Update starts enabled, because
         ' Btn_Update_Job connects by itself in that mode.
-        If GuiType = 0 Then
+        If GuiType = GUI_TYPE_NORMAL Then
             FrmMain.BtnConnect.Visible = True
         Else
             FrmMain.BtnConnect.Visible = False
         End If
 
-        If GuiType = 0 Then
+        If GuiType = GUI_TYPE_NORMAL Then
             FrmMain.BtnUpdate.Enabled = False
         Else
             FrmMain.BtnUpdate.Enabled = True

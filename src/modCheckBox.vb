@@ -16,7 +16,7 @@ Module modCheckBox
 
 		' With GuiType 1 every part is checked and hidden, so all four parts are updated with no
 		' user choice, and IsAnyChecked is always True.
-		If (modDefine.GuiType = 1) Then
+		If (modDefine.GuiType = modDefine.GUI_TYPE_SERVICE) Then
             FrmMain.ChkAllCheck.Checked = True
             FrmMain.ChkAllUncheck.Checked = False
             FrmMain.ChkMainCPU.Checked = True

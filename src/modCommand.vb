@@ -916,7 +916,7 @@ FailCmdTestWriteCpuEepromPage:
 		' already overflowed CByte above and returns False. Only addresses from &H4000 to &HFFFF
 		' are skipped. When Target is 3 and KibanType is 0, those pages are not sent: the function
 		' returns True with data, size and seqNo unchanged.
-		If (Target = 3) And (KibanType = 0) Then
+		If (Target = TARGET_ZALMENEX_R02DN) And (KibanType = KIBAN_GENRI) Then
 			If (address >= &H4000) Then
 				CmdTestReadRxEepromPage = True
 				Exit Function
@@ -999,7 +999,7 @@ FailCmdTestReadRxEepromPage:
 		' As in the read, pages at &H4000 and up report success without being sent when Target is
 		' 3 and KibanType is 0, and seqNo does not advance. Addresses of &H10000 or more have
 		' already failed at the CByte above.
-		If (Target = 3) And (KibanType = 0) Then
+		If (Target = TARGET_ZALMENEX_R02DN) And (KibanType = KIBAN_GENRI) Then
 			If (address >= &H4000) Then
 				CmdTestWriteRxEepromPage = True
 				Exit Function

@@ -338,7 +338,7 @@ exep:
         Dim strTiltle As String
 
         ' KibanType 0 on this model gets its own title.
-        If (modDefine.Target = modDefine.TARGET_ZALMENEX_R02DN) And (modDefine.KibanType = 0) Then
+        If (modDefine.Target = modDefine.TARGET_ZALMENEX_R02DN) And (modDefine.KibanType = modDefine.KIBAN_GENRI) Then
             strTiltle = modDefine.TargetInfo.strTarget & " Updater for 原理試作基板"
         Else
             strTiltle = modDefine.TargetInfo.strTarget & " Updater"
@@ -376,7 +376,7 @@ exep:
         End If
 
         FrmMain.Text = strTiltle
-        FrmMain.Width = 440
+        FrmMain.Width = modDefine.WIDTH_INIT
 
     End Sub
     Public Sub InitPos()
@@ -395,7 +395,7 @@ exep:
         ' Compact layout for the serial-number GUI. The positions assume the controls that
         ' InitForm hides.
         If modDefine.GuiType = modDefine.GUI_TYPE_SERVICE Then
-            FrmMain.Height = 220
+            FrmMain.Height = modDefine.HEIGHT_SERVICE
             FrmMain.BtnConnect.Visible = False
             FrmMain.LblSerial.Location = lblSerial_Pos
             FrmMain.TxtSerialNo.Location = txtSerialNo_Pos
@@ -413,7 +413,7 @@ exep:
 
     End Sub
     Public Sub InitDisp()
-        modDefine.DispInfo = 0
+        modDefine.DispInfo = modDefine.DISP_NORMAL
     End Sub
     Public Sub ControlFormWidth(ByVal wid As Integer)
         FrmMain.Width = wid

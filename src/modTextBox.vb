@@ -6,25 +6,25 @@ Module modTextBox
         ' unchanged.
         Select Case Target
 
-            Case 0
+            Case TARGET_ZALMENEX_R01D
                 FrmMain.MaskedTxtIP.Text = "192.168.000.001"
-                FrmMain.MaskedTxtPortNo.Text = 50000
+                FrmMain.MaskedTxtPortNo.Text = DEF_PORT_NUMBER_ZALMENEX_R01D_AND_RMU_01
 
-            Case 2
+            Case TARGET_ZALMENEX_R02D
                 FrmMain.MaskedTxtIP.Text = "192.168.000.001"
-                FrmMain.MaskedTxtPortNo.Text = 50001
+                FrmMain.MaskedTxtPortNo.Text = DEF_PORT_NUMBER_ZALMENEX_R02D
 
-            Case 1
+            Case TARGET_RMU_01
                 FrmMain.MaskedTxtIP.Text = "192.168.000.002"
-                FrmMain.MaskedTxtPortNo.Text = 50000
+                FrmMain.MaskedTxtPortNo.Text = DEF_PORT_NUMBER_ZALMENEX_R01D_AND_RMU_01
 
-            Case 3
+            Case TARGET_ZALMENEX_R02DN
                 FrmMain.MaskedTxtIP.Text = "192.168.000.001"
-                FrmMain.MaskedTxtPortNo.Text = 50002
+                FrmMain.MaskedTxtPortNo.Text = DEF_PORT_NUMBER_ZALMENEX_R02DN
 
-            Case 4
+            Case TARGET_ZALMENEX_R03D
                 FrmMain.MaskedTxtIP.Text = "192.168.000.001"
-                FrmMain.MaskedTxtPortNo.Text = 50005
+                FrmMain.MaskedTxtPortNo.Text = DEF_PORT_NUMBER_ZALMENEX_R03D
 
         End Select
 

@@ -18,7 +18,7 @@ Module modToolStrip
         FrmMain.GuiVersionToolStripMenuItem.Enabled = True
 
         ''Boot Versionの設定
-        If GuiType = 0 Then
+        If GuiType = GUI_TYPE_NORMAL Then
             ' Boot Version is disabled only when GuiType is 0.
             FrmMain.BootVersionToolStripMenuItem.Enabled = False
         Else
@@ -28,25 +28,25 @@ Module modToolStrip
         ''Apl Versionの設定
         Select Case Target
 
-            Case 0
+            Case TARGET_ZALMENEX_R01D
                 ' Apl Version is visible only for target 1, and it is disabled for every target at
                 ' start.
                 FrmMain.AplVersionToolStripMenuItem.Visible = False
                 FrmMain.AplVersionToolStripMenuItem.Enabled = False
 
-            Case 2
+            Case TARGET_ZALMENEX_R02D
                 FrmMain.AplVersionToolStripMenuItem.Visible = False
                 FrmMain.AplVersionToolStripMenuItem.Enabled = False
 
-            Case 1
+            Case TARGET_RMU_01
                 FrmMain.AplVersionToolStripMenuItem.Visible = True
                 FrmMain.AplVersionToolStripMenuItem.Enabled = False
 
-            Case 3
+            Case TARGET_ZALMENEX_R02DN
                 FrmMain.AplVersionToolStripMenuItem.Visible = False
                 FrmMain.AplVersionToolStripMenuItem.Enabled = False
 
-            Case 4
+            Case TARGET_ZALMENEX_R03D
                 FrmMain.AplVersionToolStripMenuItem.Visible = False
                 FrmMain.AplVersionToolStripMenuItem.Enabled = False
 
@@ -122,7 +122,7 @@ Module modToolStrip
         ' it.
         Select Case Target
 
-            Case 0, 2, 3, 4
+            Case TARGET_ZALMENEX_R01D, TARGET_ZALMENEX_R02D, TARGET_ZALMENEX_R02DN, TARGET_ZALMENEX_R03D
                 ''ファイル検索
                 If CheckPackage(FrmMain.LblReadPath.Text, stPathName) = True Then
                     ''通信判定
@@ -144,7 +144,7 @@ Module modToolStrip
                     Call SubMsg(MSG_WARNING_PACKAGE)
                 End If
 
-            Case 1
+            Case TARGET_RMU_01
                 ''処理なし
 
         End Select
@@ -190,7 +190,7 @@ ERR_END:
 
         ' GuiType 1 connects, checks and disconnects around the command. Other values send the
         ' command without connecting here.
-        If GuiType = 1 Then
+        If GuiType = GUI_TYPE_SERVICE Then
             ''通信設定
             If ConnectTarget() = True Then
                 ''通信対象のチェック
@@ -313,11 +313,11 @@ ERR0:
             ''ProgressBarメッセージを空にする
             PutProgressBarMsg("")
             ''表示モード設定
-            DispInfo = 1
+            DispInfo = DISP_DEBUG
             ''Toolstrip設定
             Call ControlTlEnabled(False, True)
             ' Boot mode widens the form to 750, and Return narrows it back to 440.
-            Call ControlFormWidth(750)
+            Call ControlFormWidth(WIDTH_DEBUG)
             Exit Sub
         End If
 
@@ -337,12 +337,12 @@ ERR1:
         On Error GoTo ERR1
 
         ''表示モード設定
-        DispInfo = 0
+        DispInfo = DISP_NORMAL
         ''Toolstrip設定
         Call ControlTlEnabled(True, False)
         ' Display mode, menu and width are reset before RebootJob runs, so they return to normal
         ' even when the reboot fails and message 135 is shown.
-        Call ControlFormWidth(440)
+        Call ControlFormWidth(WIDTH_INIT)
 
         ''[コマンド]通信チェック
         Dim lngMsg As Integer
