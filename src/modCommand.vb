@@ -54,15 +54,15 @@ Module modCommand
 		length = UBound(sndBuf)
 		
 		'CMD_CFG_FLASH_TYPE_READ
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		' Bytes 2 and 3 hold length - 4, high byte first. That is the count of bytes from index 4
 		' to length - 1. Here length is 6, so the field is &H0002 and covers the two command bytes
 		' at 4 and 5. A value over &HFFFF overflows CByte and ends in False.
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H1s
-		sndBuf(5) = &H0s
+		sndBuf(4) = TARGET_FPGA_CFG
+		sndBuf(5) = CMD_CFG_FLASH_TYPE_READ
 		
 		If (SendEthernetPacket(sndBuf, length, rcvBuf, size) = False) Then
 			GoTo FailCmdCfgFlashTypeRead
@@ -100,12 +100,12 @@ FailCmdCfgFlashTypeRead:
 		length = UBound(sndBuf)
 		
 		'CMD_CFG_FLASH_SECTOR_ERASE
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H1s
-		sndBuf(5) = &H1s
+		sndBuf(4) = TARGET_FPGA_CFG
+		sndBuf(5) = CMD_CFG_FLASH_SECTOR_ERASE
 		' sectorNo must be 0 to 255, since larger values overflow CByte and return False. length 9
 		' gives a length field of 5: two command bytes, the sector and two zero bytes.
 		sndBuf(6) = CByte(sectorNo)
@@ -144,12 +144,12 @@ FailCmdCfgFlashSectorEraseProc:
 		length = UBound(sndBuf)
 		
 		'CMD_CFG_FLASH_BULK_ERASE
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H1s
-		sndBuf(5) = &H2s
+		sndBuf(4) = TARGET_FPGA_CFG
+		sndBuf(5) = CMD_CFG_FLASH_BULK_ERASE
 		
 		If (SendEthernetPacket(sndBuf, length, rcvBuf, size) = False) Then
 			GoTo FailCmdCfgFlashBulkEraseProc
@@ -190,12 +190,12 @@ FailCmdCfgFlashBulkEraseProc:
 		length = tWriteData.size + 9
 		
 		'CMD_CFG_FLASH_PAGE_PROGRAM
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H1s
-		sndBuf(5) = &H3s
+		sndBuf(4) = TARGET_FPGA_CFG
+		sndBuf(5) = CMD_CFG_FLASH_PAGE_PROGRAM
 		' Three-byte address, high byte first: &H012345 goes out as &H01, &H23, &H45. An address
 		' of &H1000000 or more, or a negative one, overflows CByte and returns False.
 		sndBuf(6) = CByte(address \ &H10000)
@@ -240,12 +240,12 @@ FailCmdCfgFlashPageProgramProc:
 		sndLength = UBound(sndBuf)
 		
 		'CMD_CFG_FLASH_PAGE_READ
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((sndLength - 4) \ &H100)
 		sndBuf(3) = CByte((sndLength - 4) Mod &H100)
-		sndBuf(4) = &H1s
-		sndBuf(5) = &H4s
+		sndBuf(4) = TARGET_FPGA_CFG
+		sndBuf(5) = CMD_CFG_FLASH_PAGE_READ
 		sndBuf(6) = CByte(address \ &H10000)
 		address = address Mod &H10000
 		sndBuf(7) = CByte(address \ &H100)
@@ -292,12 +292,12 @@ FailCmdCfgFlashPageReadProc:
 		length = UBound(sndBuf)
 		
 		'CMD_RM_CPU_TYPE_READ
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H2s
-		sndBuf(5) = &H0s
+		sndBuf(4) = TARGET_RM_FLASH
+		sndBuf(5) = CMD_RM_CPU_TYPE_READ
 		
 		If (SendEthernetPacket(sndBuf, length, rcvBuf, size) = False) Then
 			GoTo FailCmdRmCpuTypeReadProc
@@ -331,12 +331,12 @@ FailCmdRmCpuTypeReadProc:
 		length = UBound(sndBuf)
 		
 		'CMD_RM_FLASH_BULK_ERASE
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H2s
-		sndBuf(5) = &H1s
+		sndBuf(4) = TARGET_RM_FLASH
+		sndBuf(5) = CMD_RM_FLASH_BULK_ERASE
 		
 		If (SendEthernetPacket(sndBuf, length, rcvBuf, size) = False) Then
 			GoTo FailCmdRmFlashBulkErase
@@ -375,12 +375,12 @@ FailCmdRmFlashBulkErase:
 		length = UBound(sndBuf)
 		
 		'CMD_RM_FLASH_PAGE_PROGRAM
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H2s
-		sndBuf(5) = &H2s
+		sndBuf(4) = TARGET_RM_FLASH
+		sndBuf(5) = CMD_RM_FLASH_PAGE_PROGRAM
 		sndBuf(6) = CByte(address \ &H10000)
 		address = address Mod &H10000
 		sndBuf(7) = CByte(address \ &H100)
@@ -424,12 +424,12 @@ FailCmdRmFlashPageProgram:
 		sndLength = UBound(sndBuf)
 		
 		'CMD_RM_FLASH_PAGE_READ
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((sndLength - 4) \ &H100)
 		sndBuf(3) = CByte((sndLength - 4) Mod &H100)
-		sndBuf(4) = &H2s
-		sndBuf(5) = &H3s
+		sndBuf(4) = TARGET_RM_FLASH
+		sndBuf(5) = CMD_RM_FLASH_PAGE_READ
 		sndBuf(6) = CByte(address \ &H10000)
 		address = address Mod &H10000
 		sndBuf(7) = CByte(address \ &H100)
@@ -478,12 +478,12 @@ FailCmdRmFlashPageRead:
 		length = UBound(sndBuf)
 		
 		'CMD_RM_EEPROM_PAGE_WRITE
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H2s
-		sndBuf(5) = &H4s
+		sndBuf(4) = TARGET_RM_FLASH
+		sndBuf(5) = CMD_RM_EEPROM_PAGE_WRITE
 		' Two-byte EEPROM address, high byte first. An address of &H10000 or more overflows CByte
 		' and returns False.
 		sndBuf(6) = CByte(address \ &H100)
@@ -527,12 +527,12 @@ FailCmdRmEepromPageWrite:
 		sndLength = UBound(sndBuf)
 		
 		'CMD_RM_EEPROM_PAGE_READ
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((sndLength - 4) \ &H100)
 		sndBuf(3) = CByte((sndLength - 4) Mod &H100)
-		sndBuf(4) = &H2s
-		sndBuf(5) = &H5s
+		sndBuf(4) = TARGET_RM_FLASH
+		sndBuf(5) = CMD_RM_EEPROM_PAGE_READ
 		' Two-byte address, high byte first. length 8 gives a length field of 4: two command bytes
 		' and the address.
 		sndBuf(6) = CByte(address \ &H100)
@@ -576,12 +576,12 @@ FailCmdRmEepromPageRead:
 		length = UBound(sndBuf)
 		
 		'CMD_RM_FUSE_LOCK_BIT_WRITE
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H2s
-		sndBuf(5) = &H6s
+		sndBuf(4) = TARGET_RM_FLASH
+		sndBuf(5) = CMD_RM_FUSE_LOCK_BIT_WRITE
 		' Bytes go out as lock, extended fuse, upper fuse, lower fuse. CmdRmFuseLockBitRead reads
 		' the reply back in the same order.
 		sndBuf(6) = tWriteData.lock
@@ -621,12 +621,12 @@ FailCmdRmFuseLockBitWrite:
 		length = UBound(sndBuf)
 		
 		'CMD_RM_FUSE_LOCK_BIT_READ
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H2s
-		sndBuf(5) = &H7s
+		sndBuf(4) = TARGET_RM_FLASH
+		sndBuf(5) = CMD_RM_FUSE_LOCK_BIT_READ
 		
 		If (SendEthernetPacket(sndBuf, length, rcvBuf, size) = False) Then
 			GoTo FailCmdRmFuseLockBitRead
@@ -668,12 +668,12 @@ FailCmdRmFuseLockBitRead:
 		length = UBound(sndBuf)
 		
 		'CMD_TEST_MAIN_CPU_VERSION_READ
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H3s
-		sndBuf(5) = &H0s
+		sndBuf(4) = TARGET_TEST
+		sndBuf(5) = CMD_TEST_READ_MAIN_CPU_VERSION
 		
 		If (SendEthernetPacket(sndBuf, length, rcvBuf, size) = False) Then
 			GoTo FailCmdTestReadMainCpuVersion
@@ -714,12 +714,12 @@ FailCmdTestReadMainCpuVersion:
 		length = UBound(sndBuf)
 		
 		'CMD_TEST_FPGA_VERSION_READ
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H3s
-		sndBuf(5) = &H1s
+		sndBuf(4) = TARGET_TEST
+		sndBuf(5) = CMD_TEST_READ_FPGA_VERSION
 		
 		If (SendEthernetPacket(sndBuf, length, rcvBuf, size) = False) Then
 			GoTo FailCmdTestReadFpgaVersion
@@ -758,12 +758,12 @@ FailCmdTestReadFpgaVersion:
 		length = UBound(sndBuf)
 		
 		'CMD_TEST_RM_CPU_VERSION_READ
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H3s
-		sndBuf(5) = &H2s
+		sndBuf(4) = TARGET_TEST
+		sndBuf(5) = CMD_TEST_READ_RM_CPU_VERSION
 		
 		If (SendEthernetPacket(sndBuf, length, rcvBuf, size) = False) Then
 			GoTo FailCmdTestReadRmCpuVersion
@@ -804,12 +804,12 @@ FailCmdTestReadRmCpuVersion:
 		length = UBound(sndBuf)
 		
 		'CMD_TEST_CPU_EEPROM_PAGE_READ
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H3s
-		sndBuf(5) = &H3s
+		sndBuf(4) = TARGET_TEST
+		sndBuf(5) = CMD_TEST_READ_CPU_EEPROM_PAGE
 		sndBuf(6) = CByte(address \ &H100)
 		sndBuf(7) = CByte(address Mod &H100)
 		
@@ -853,12 +853,12 @@ FailCmdTestReadCpuEepromPage:
 		length = UBound(sndBuf)
 		
 		'CMD_TEST_CPU_EEPROM_PAGE_WRITE
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H3s
-		sndBuf(5) = &H4s
+		sndBuf(4) = TARGET_TEST
+		sndBuf(5) = CMD_TEST_WRITE_CPU_EEPROM_PAGE
 		
 		address = ptWriteData.address
 		length = UBound(sndBuf)
@@ -903,12 +903,12 @@ FailCmdTestWriteCpuEepromPage:
 		length = UBound(sndBuf)
 		
 		'CMD_TEST_RX_EEPROM_PAGE_READ
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H3s
-		sndBuf(5) = &H5s
+		sndBuf(4) = TARGET_TEST
+		sndBuf(5) = CMD_TEST_READ_RX_EEPROM_PAGE
 		sndBuf(6) = CByte(address \ &H100)
 		sndBuf(7) = CByte(address Mod &H100)
 		
@@ -917,7 +917,7 @@ FailCmdTestWriteCpuEepromPage:
 		' are skipped. When Target is 3 and KibanType is 0, those pages are not sent: the function
 		' returns True with data, size and seqNo unchanged.
 		If (Target = TARGET_ZALMENEX_R02DN) And (KibanType = KIBAN_GENRI) Then
-			If (address >= &H4000) Then
+			If (address >= RX_EEPROM_SIZE_V3_TMP) Then
 				CmdTestReadRxEepromPage = True
 				Exit Function
 			End If
@@ -982,12 +982,12 @@ FailCmdTestReadRxEepromPage:
 		length = UBound(sndBuf)
 		
 		'CMD_TEST_RX_EEPROM_PAGE_WRITE
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H3s
-		sndBuf(5) = &H6s
+		sndBuf(4) = TARGET_TEST
+		sndBuf(5) = CMD_TEST_WRITE_RX_EEPROM_PAGE
 		sndBuf(6) = CByte(address \ &H100)
 		sndBuf(7) = CByte(address Mod &H100)
 		' length 40 gives a length field of 36: two command bytes, two address bytes and 32 data
@@ -1000,7 +1000,7 @@ FailCmdTestReadRxEepromPage:
 		' 3 and KibanType is 0, and seqNo does not advance. Addresses of &H10000 or more have
 		' already failed at the CByte above.
 		If (Target = TARGET_ZALMENEX_R02DN) And (KibanType = KIBAN_GENRI) Then
-			If (address >= &H4000) Then
+			If (address >= RX_EEPROM_SIZE_V3_TMP) Then
 				CmdTestWriteRxEepromPage = True
 				Exit Function
 			End If
@@ -1046,12 +1046,12 @@ FailCmdTestWriteRxEepromPage:
 		length = UBound(sndBuf)
 		
 		'CMD_MAIN_CPU_FLASH_SECTOR_ERASE
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H5s
-		sndBuf(5) = &H0s
+		sndBuf(4) = TARGET_MAIN_CPU
+		sndBuf(5) = CMD_MAIN_CPU_FLASH_SECTOR_ERASE
 		' length 7 gives a length field of 3: two command bytes and sectorArea.
 		sndBuf(6) = sectorArea
 		
@@ -1095,12 +1095,12 @@ FailCmdMainCpuFlashSectorErase:
 		ReDim sndBuf(length)
 		
 		'CMD_MAIN_CPU_FLASH_PAGE_WRITE
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H5s
-		sndBuf(5) = &H1s
+		sndBuf(4) = TARGET_MAIN_CPU
+		sndBuf(5) = CMD_MAIN_CPU_FLASH_PAGE_WRITE
 		' Four-byte address, high byte first: &H00012345 goes out as &H00, &H01, &H23, &H45.
 		' Values above &HFFFFFFFF or below 0 overflow CByte and return False.
 		sndBuf(6) = CByte(address \ &H1000000)
@@ -1150,12 +1150,12 @@ FailCmdMainCpuFlashPageWrite:
 		sndLength = UBound(sndBuf)
 		
 		'CMD_MAIN_CPU_FLASH_PAGE_READ
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((sndLength - 4) \ &H100)
 		sndBuf(3) = CByte((sndLength - 4) Mod &H100)
-		sndBuf(4) = &H5s
-		sndBuf(5) = &H2s
+		sndBuf(4) = TARGET_MAIN_CPU
+		sndBuf(5) = CMD_MAIN_CPU_FLASH_PAGE_READ
 		sndBuf(6) = CByte(address \ &H1000000)
 		address = address Mod &H1000000
 		sndBuf(7) = CByte(address \ &H10000)
@@ -1237,12 +1237,12 @@ FailCmdMainCpuFlashWordRead:
 		length = UBound(sndBuf)
 		
 		'CMD_MAIN_CPU_REBOOT
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H5s
-		sndBuf(5) = &H5s
+		sndBuf(4) = TARGET_MAIN_CPU
+		sndBuf(5) = CMD_MAIN_CPU_REBOOT_REQUEST
 		
 		If (SendEthernetPacket(sndBuf, length, rcvBuf, size) = False) Then
 			GoTo FailCmdMainCpuReboot
@@ -1276,12 +1276,12 @@ FailCmdMainCpuReboot:
 		length = UBound(sndBuf)
 		
 		'CMD_MAIN_CPU_ENTER_SELF_PROGRAM
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H5s
-		sndBuf(5) = &H6s
+		sndBuf(4) = TARGET_MAIN_CPU
+		sndBuf(5) = CMD_MAIN_CPU_ENTER_SELF_PROGRAM
 		
 		If (SendEthernetPacket(sndBuf, length, rcvBuf, size) = False) Then
 			GoTo FailCmdMainCpuEnterSelfProgram
@@ -1316,12 +1316,12 @@ FailCmdMainCpuEnterSelfProgram:
 		length = UBound(sndBuf)
 		
 		'CMD_MAIN_CPU_BOOT_VERSION_INFO
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H5s
-		sndBuf(5) = &H7s
+		sndBuf(4) = TARGET_MAIN_CPU
+		sndBuf(5) = CMD_MAIN_CPU_BOOT_VERSION_INFO
 		
 		If (SendEthernetPacket(sndBuf, length, rcvBuf, size) = False) Then
 			GoTo FailCmdMainCpuBootVersionInfo
@@ -1361,12 +1361,12 @@ FailCmdMainCpuBootVersionInfo:
 		length = UBound(sndBuf)
 		
 		'CMD_MAIN_CPU_SELECT_CFG_FLASH
-		sndBuf(0) = &H1s
+		sndBuf(0) = PACKET_KIND
 		sndBuf(1) = CByte(seqNo)
 		sndBuf(2) = CByte((length - 4) \ &H100)
 		sndBuf(3) = CByte((length - 4) Mod &H100)
-		sndBuf(4) = &H5s
-		sndBuf(5) = &H8s
+		sndBuf(4) = TARGET_MAIN_CPU
+		sndBuf(5) = CMD_MAIN_CPU_CFG_FLASH_SELECT
 		' Target here is the parameter, which hides the Target tested by the RX EEPROM functions.
 		' It is passed ByRef but never changed.
 		sndBuf(6) = Target
