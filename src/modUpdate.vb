@@ -42,14 +42,14 @@ Module modUpdate
                 If ConfigurationRomId = &H20 Then
                     For i = 0 To UBound(tData)
                         For j = 0 To UBound(tData(i).data)
-                            tData(i).data(j) = FncChangeMsbLsb(CByte(tData(i).data(j)))
+                            tData(i).data(j) = FncChangeMsbLsb(tData(i).data(j))
                         Next
                     Next
                 End If
             Case TARGET_ZALMENEX_R03D
                 For i = 0 To UBound(tData)
                     For j = 0 To UBound(tData(i).data)
-                        tData(i).data(j) = FncChangeMsbLsb(CByte(tData(i).data(j)))
+                        tData(i).data(j) = FncChangeMsbLsb(tData(i).data(j))
                     Next
                 Next
         End Select
@@ -98,7 +98,7 @@ JumpUpdate_FPGA:
         ' tMax comes from the caller's first page buffer, so the caller's ReDim of data sets the
         ' size of every page.
         tMax = UBound(ptData(UBound(ptData)).data)
-        ptData(0).size = 256
+        ptData(0).size = CFG_PAGE_SIZE
 
         For i = 0 To UBound(strFile)
             str = strFile(i)
@@ -124,7 +124,7 @@ JumpUpdate_FPGA:
                         iFileData(uFileIndex) = CInt("&H" & Mid(str, 10 + j * 2, 2))
                         uFileIndex = uFileIndex + 1
 
-                        If uFileIndex = 256 Then
+                        If uFileIndex = CFG_PAGE_SIZE Then
                             uFileIndex = 0
 
                             ' uFileAddrLow still holds the address of the byte just stored, so
@@ -141,7 +141,7 @@ JumpUpdate_FPGA:
                             ' receives the partial page at the end-of-file record.
                             ReDim Preserve ptData(UBound(ptData) + 1)
                             ReDim Preserve ptData(UBound(ptData)).data(tMax)
-                            ptData(UBound(ptData)).size = 256
+                            ptData(UBound(ptData)).size = CFG_PAGE_SIZE
                         End If
 
                         uFileAddrLow = uFileAddrLow + 1
@@ -207,14 +207,14 @@ JumpGetCfgFlashType:
 
         Select Case Target
             Case TARGET_ZALMENEX_R01D, TARGET_ZALMENEX_R02D
-                Address = 0
-                End_Address = 15
+                Address = START_SECTOR_NUMBER
+                End_Address = END_SECTOR_NUMBER
             Case TARGET_ZALMENEX_R02DN
-                Address = 0
-                End_Address = 31
+                Address = START_SECTOR_NUMBER_ZALMENEX_R02DN
+                End_Address = END_SECTOR_NUMBER_ZALMENEX_R02DN
             Case TARGET_ZALMENEX_R03D
-                Address = 0
-                End_Address = 254
+                Address = START_SECTOR_NUMBER_ZALMENEX_R03D
+                End_Address = END_SECTOR_NUMBER_ZALMENEX_R03D
         End Select
 
         My.Application.DoEvents()
@@ -376,7 +376,7 @@ JumpUpdate_RmCPU:
         On Error GoTo JumpMakeRmCpuData
 
         tMax = UBound(ptData(UBound(ptData)).data)
-        ptData(0).size = 256
+        ptData(0).size = RM_CPU_PAGE_SIZE
 
         For i = 0 To UBound(strFile)
             str = strFile(i)
@@ -404,7 +404,7 @@ JumpUpdate_RmCPU:
 
                     ReDim Preserve ptData(UBound(ptData) + 1)
                     ReDim Preserve ptData(UBound(ptData)).data(tMax)
-                    ptData(UBound(ptData)).size = 256
+                    ptData(UBound(ptData)).size = RM_CPU_PAGE_SIZE
 
                     For lSpace = 0 To 255
                         ptData(UBound(ptData)).data(lSpace) = &HFF
@@ -555,16 +555,16 @@ JumpUpdate_ChPlan:
 
         Select Case Target
             Case TARGET_ZALMENEX_R01D, TARGET_ZALMENEX_R02D
-                intAddressStart = &H200
-                intAddressEnd = &H1FFF
+                intAddressStart = RX_EEPROM_MIN_ADDRESS_V2
+                intAddressEnd = RX_EEPROM_MAX_ADDRESS_V2
             Case TARGET_ZALMENEX_R02DN, TARGET_ZALMENEX_R03D
-                intAddressStart = &H600
-                intAddressEnd = &H7FFF
+                intAddressStart = RX_EEPROM_MIN_ADDRESS_V3
+                intAddressEnd = RX_EEPROM_MAX_ADDRESS_V3
         End Select
 
         Dim tMax As Integer
         tMax = UBound(ptData(UBound(ptData)).data)
-        ptData(0).size = 32
+        ptData(0).size = RX_EEPROM_PAGE_SIZE
         For i = 0 To UBound(strFile)
             str = strFile(i)
             [type] = CInt("&H" & Mid(str, 8, 2))
@@ -591,7 +591,7 @@ JumpUpdate_ChPlan:
                         iFileData(uFileIndex) = CInt("&H" & Mid(str, 10 + j * 2, 2))
                         uFileIndex = uFileIndex + 1
 
-                        If uFileIndex = 32 Then
+                        If uFileIndex = RX_EEPROM_PAGE_SIZE Then
                             uFileIndex = 0
 
                             ' The page start is the last stored byte minus 31, so last byte &H21F
@@ -605,7 +605,7 @@ JumpUpdate_ChPlan:
 
                             ReDim Preserve ptData(UBound(ptData) + 1)
                             ReDim Preserve ptData(UBound(ptData)).data(tMax)
-                            ptData(UBound(ptData)).size = 32
+                            ptData(UBound(ptData)).size = RX_EEPROM_PAGE_SIZE
                         End If
                         uFileAddrLow = uFileAddrLow + 1
                     Next
@@ -790,7 +790,7 @@ JumpUpdate_MainCPU:
         ' Number of 1024-byte pages from the fixed start to that end, plus one. An end of
         ' &HC0A1000 gives &H900 \ &H400 + 1 = 3. On any error the function falls through and
         ' returns 0, which Update_MainCPU treats as failure.
-        intDataSize = (lAddressLast - lAdressFirst) \ &H400 + 1
+        intDataSize = (lAddressLast - lAdressFirst) \ MAIN_CPU_PAGE_SIZE + 1
         Return intDataSize
 
 JumpGetDataSize:
@@ -822,7 +822,7 @@ JumpGetDataSize:
         For i = 0 To UBound(strFile)
             ' Sets the size on whichever page is current at each line, so every page the loop
             ' reaches gets 1024.
-            ptData(lArrayIndex).size = 1024
+            ptData(lArrayIndex).size = MAIN_CPU_PAGE_SIZE
 
             ' lAddressTmp holds the previous line's address for the new-page test. It is 0 on the
             ' first data line.
@@ -869,7 +869,7 @@ JumpGetDataSize:
                         If lAddressTmp >= &HC0A0700 Then
                             If _
                                 ((lAddress - lAddressTmp) > &H10) _
-                                AndAlso ((lAddress And &HFFFC00) - (lAddressTmp And &HFFFC00) >= &H400) _
+                                AndAlso ((lAddress And APL_ADDRESS_MASK) - (lAddressTmp And APL_ADDRESS_MASK) >= MAIN_CPU_PAGE_SIZE) _
                             Then
 
                                 lIndex = 0
@@ -878,7 +878,7 @@ JumpGetDataSize:
                         End If
 
                         ' The page address keeps only bits 10 to 23, so &H0C0A0712 gives &H0A0400.
-                        ptData(lArrayIndex).address = lAddress And &HFFFC00
+                        ptData(lArrayIndex).address = lAddress And APL_ADDRESS_MASK
 
                         From0To1Tmp = "&H" & Mid(strFile(i), 3, 2)
                         lSpace = From0To1Tmp - &H5
@@ -951,7 +951,7 @@ JumpMakeMainCpuData:
         On Error GoTo JumpMakeMainCpuDataHex
 
         tMax = UBound(ptData(UBound(ptData)).data)
-        ptData(0).size = 1024
+        ptData(0).size = MAIN_CPU_PAGE_SIZE
 
         For i = 0 To UBound(strFile)
 
@@ -971,7 +971,7 @@ JumpMakeMainCpuData:
 
                     ' Only data whose linear address lies in &H20000 to &HFFFFF is kept. Records
                     ' outside that range are skipped whole.
-                    If (uFileAddrHigh * &H10000 + uFileAddrLow >= &H20000) And (uFileAddrHigh * &H10000 + uFileAddrLow <= &HFFFFF) Then
+                    If (uFileAddrHigh * &H10000 + uFileAddrLow >= APL_START_ADDRESS_R02DN) And (uFileAddrHigh * &H10000 + uFileAddrLow <= APL_END_ADDRESS_R02DN) Then
 
                         ' The offset inside the 1024-byte page comes from the low 10 address bits.
                         uFileIndex = CInt("&H" & Mid(str, 4, 4)) And &H3FF
@@ -980,7 +980,7 @@ JumpMakeMainCpuData:
                             iFileData(uFileIndex) = CInt("&H" & Mid(str, 10 + j * 2, 2))
                             uFileIndex = uFileIndex + 1
 
-                            If uFileIndex = 1024 Then
+                            If uFileIndex = MAIN_CPU_PAGE_SIZE Then
                                 uFileIndex = 0
 
                                 ' The page start is the last stored byte minus 1023, so last byte
@@ -994,7 +994,7 @@ JumpMakeMainCpuData:
 
                                 ReDim Preserve ptData(UBound(ptData) + 1)
                                 ReDim Preserve ptData(UBound(ptData)).data(tMax)
-                                ptData(UBound(ptData)).size = 1024
+                                ptData(UBound(ptData)).size = MAIN_CPU_PAGE_SIZE
 
                             End If
 
@@ -1037,11 +1037,11 @@ JumpMakeMainCpuDataHex:
 
         Select Case Target
             Case TARGET_ZALMENEX_R01D, TARGET_RMU_01, TARGET_ZALMENEX_R02D
-                Address = &H8
-                End_Address = &H20
+                Address = START_SECTOR_AREA
+                End_Address = END_SECTOR_AREA
             Case TARGET_ZALMENEX_R02DN, TARGET_ZALMENEX_R03D
-                Address = &H20
-                End_Address = &HFF
+                Address = START_SECTOR_AREA_ZALMENEX_R02DN
+                End_Address = END_SECTOR_AREA_ZALMENEX_R02DN
         End Select
 
         SetProgressBarValue(0)
