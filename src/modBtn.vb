@@ -713,7 +713,7 @@ L0:
         End If
 
         ' ログインシーケンス
-        If Not CmdUdpConnectionRequest(1, data) Then
+        If Not CmdUdpConnectionRequest(PACKET_WRITE, data) Then
             errCode = MSG_ERR_TARGET
             GoTo L0
         End If
@@ -725,10 +725,10 @@ L0:
         End If
 
         ' set serial
-        data(0) = &HFF
+        data(0) = DATA_DUMMY
 
         ' シリアル設定
-        If Not CmdTcpSerialNumberSetting(1, data) Then
+        If Not CmdTcpSerialNumberSetting(PACKET_WRITE, data) Then
             errCode = MSG_ERR_WRITE_SERIAL
             GoTo L0
         End If

@@ -71,7 +71,7 @@ Module modEthernet
                     End If
                     ' cnt is checked before it is raised, so up to 6 pings are sent with 5 waits
                     ' between them.
-                    If cnt >= 5 Then
+                    If cnt >= MAX_CONNECT_CNT Then
                         Exit Function
                     End If
                     cnt = cnt + 1

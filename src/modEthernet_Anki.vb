@@ -148,7 +148,7 @@ Module modEthernet_Anki
                                     If (totalReadSize = GET_RCV_SIZE_ANKI) Then
                                         ' Example: bytes 5 and 6 of 00 20 give 32 + 2 = 34 bytes
                                         ' after the header, 41 in all.
-                                        dataSize = ((pRcvData(5) * 256) + pRcvData(6)) + 2    'live
+                                        dataSize = ((pRcvData(5) * 256) + pRcvData(6)) + CHECK_SUM_SIZE    'live
 
                                         If (GET_RCV_SIZE_ANKI + dataSize) > pRcvData.Length Then
                                             Return (False)
@@ -240,7 +240,7 @@ Module modEthernet_Anki
                     ClrTimUdpRcv()
                     ' Set before BeginReceive, so a quick reply cannot write 0 and then be
                     ' overwritten back to waiting. Nonzero means a reply is still awaited.
-                    UdpRcvState = WAIT_2SEC
+                    UdpRcvState = UDP_UNI_PEND_RCV
 
                     .BeginReceive(AddressOf receivecallback, S)
 
@@ -302,7 +302,7 @@ Module modEthernet_Anki
 
                 Try
                     ClrTimUdpRcv()
-                    UdpRcvState = WAIT_2SEC
+                    UdpRcvState = UDP_UNI_PEND_RCV
 
                     .BeginReceive(AddressOf receivecallback, S)
 
@@ -325,7 +325,6 @@ Module modEthernet_Anki
         Dim c As Integer
         Dim u As UdpClient = CType(AR.AsyncState, UDPState).u
         Dim e As IPEndPoint = CType(AR.AsyncState, UDPState).e
-        Dim ipaadd As IPAddress
         Dim bytes() As Byte
         Dim lastIndex As Integer
         ' EndReceive replaces e with the sender's endpoint. It throws when the wait closed the
@@ -335,19 +334,18 @@ Module modEthernet_Anki
         Catch ex As Exception
             Exit Sub
         End Try
-        ipaadd = e.Address
         ' A datagram shorter than the header is dropped, and UdpRcvState keeps its wait value.
         If (bytes Is Nothing) OrElse (bytes.Length < GET_RCV_SIZE_ANKI) Then
             Exit Sub
         End If
-        UdpRcvSize = (256 * bytes(5)) + bytes(6) + 2 + 7 'rev use anki 
+        UdpRcvSize = (256 * bytes(5)) + bytes(6) + CHECK_SUM_SIZE + GET_RCV_SIZE_ANKI 'rev use anki 
         ' Copies up to the shorter of the two arrays. Extra received bytes are dropped.
         lastIndex = Math.Min(UBound(bytes), UBound(UdpRcvData))
         For c = 0 To lastIndex
             UdpRcvData(c) = bytes(c)
         Next
         ' Cleared only after the copy, so a poll that sees 0 finds the data already in place.
-        UdpRcvState = 0
+        UdpRcvState = UDP_UNI_RCV_IDLE
 
     End Sub
 

@@ -36,19 +36,19 @@ Module modTcpCommand_Anki
         ' This is the byte count sent: 10 for a read, 13 with data. The length field subtracts
         ' the 7-byte header and the 2-byte &HAA trailer: 10 - 9 = 1, 13 - 9 = 4.
         datalength = UBound(pDataArray)
-        pDataArray(0) = &H3
+        pDataArray(0) = PACKET_KIND_R01D_PRODUCTION
         pDataArray(1) = seqNo
         pDataArray(2) = rw Or &H80
         pDataArray(3) = rw
-        pDataArray(4) = &H92
+        pDataArray(4) = CMD_SERIAL_NUMBER_SETTING
         pDataArray(5) = (datalength - 9) \ &H100&
         pDataArray(6) = (datalength - 9) Mod &H100&
 
         Select Case rw
             Case PACKET_READ
-                pDataArray(7) = &HFF
-                pDataArray(8) = &HAA
-                pDataArray(9) = &HAA
+                pDataArray(7) = DATA_DUMMY
+                pDataArray(8) = CHECK_SUM_DUMMY
+                pDataArray(9) = CHECK_SUM_DUMMY
             Case PACKET_WRITE
                 With FrmMain
                     Dim buf As String = .TxtSerialNo.Text
@@ -61,13 +61,13 @@ Module modTcpCommand_Anki
                     pDataArray(9) = (sn Mod &H10000) \ &H100
                     pDataArray(10) = sn Mod &H100
 
-                    pDataArray(11) = &HAA
-                    pDataArray(12) = &HAA
+                    pDataArray(11) = CHECK_SUM_DUMMY
+                    pDataArray(12) = CHECK_SUM_DUMMY
                 End With
         End Select
 
         If modEthernet_Anki.TcpSendPacket_Anki(pDataArray, datalength, byDataSet, rcvLength) = True Then
-            If byDataSet(3) = &H41 Then
+            If byDataSet(3) = CMD_ACK Then
                 If rw = PACKET_READ Then
                     For ii = 0 To UBound(pDataDetail)
                         ' /--- byDataSet(7)・・・関数のコマンド名以外が始まる位置

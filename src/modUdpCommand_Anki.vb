@@ -73,19 +73,19 @@ Module modUdpCommand_Anki
         ''配列の要素数の取得
         lngLength = UBound(bytCmd)
         ''パケット作成
-        bytCmd(0) = &H1S                        ''header 1byte
+        bytCmd(0) = PACKET_KIND_R01DGUI_R01D    ''header 1byte
         ' seqNo advances only after an ACK, so a failed or timed-out request reuses the same
         ' number next time.
         bytCmd(1) = CByte(seqNo)                ''sequence 1byte
         bytCmd(2) = &H0S                        ''Node No. 1byte(0x00 fixed)
         bytCmd(3) = rw                          ''r/w 1byte
-        bytCmd(4) = &HAS                        ''command 1byte(Information detectionコマンドコード 0x0A)
+        bytCmd(4) = CMD_DETECT_DEVICE           ''command 1byte(Information detectionコマンドコード 0x0A)
         ' The data length is lngLength - 9 = 1, which is sent as MSB 0x00 and LSB 0x01.
         bytCmd(5) = CByte((lngLength - 9) \ &H100S)            ''MSB data length 1byte
         bytCmd(6) = CByte((lngLength - 9) Mod &H100S)           ''LSB data length 1byte
-        bytCmd(7) = &HFFS                        ''Always FF_H 1byte
-        bytCmd(8) = &HAAS                        ''header 1byte
-        bytCmd(9) = &HAAS                        ''header 1byte
+        bytCmd(7) = DATA_DUMMY                  ''Always FF_H 1byte
+        bytCmd(8) = CHECK_SUM_DUMMY             ''header 1byte
+        bytCmd(9) = CHECK_SUM_DUMMY             ''header 1byte
 
         ''データ送信------------------------------------------------------------------
         ''Broadcast送信
@@ -181,18 +181,18 @@ Module modUdpCommand_Anki
         ''配列の要素数の取得
         lngLength = UBound(bytCmd)
         ''パケット作成
-        bytCmd(0) = &H1S                        ''header 1byte
+        bytCmd(0) = PACKET_KIND_R01DGUI_R01D    ''header 1byte
         bytCmd(1) = CByte(seqNo)                ''sequence 1byte
         bytCmd(2) = &H0S                        ''Node No. 1byte(0x00 fixed)
         bytCmd(3) = rw                          ''r/w 1byte
         ' The frame is identical to the detection frame except for command 0x0B, and it is sent
         ' unicast instead of broadcast.
-        bytCmd(4) = &HBS                        ''command 1byte(Connection Requestコマンドコード 0x0B)
+        bytCmd(4) = CMD_CONNECTION_REQUEST      ''command 1byte(Connection Requestコマンドコード 0x0B)
         bytCmd(5) = CByte((lngLength - 9) \ &H100S)            ''MSB data length 1byte
         bytCmd(6) = CByte((lngLength - 9) Mod &H100S)           ''LSB data length 1byte
-        bytCmd(7) = &HFFS                        ''Always FF_H 1byte
-        bytCmd(8) = &HAAS                        ''header 1byte
-        bytCmd(9) = &HAAS                        ''header 1byte
+        bytCmd(7) = DATA_DUMMY                  ''Always FF_H 1byte
+        bytCmd(8) = CHECK_SUM_DUMMY             ''header 1byte
+        bytCmd(9) = CHECK_SUM_DUMMY             ''header 1byte
 
         ''データ送信------------------------------------------------------------------
         ''Unicast送信
