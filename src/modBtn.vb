@@ -206,7 +206,7 @@ L1:
         ' IsChecked indices follow the check boxes forced above: 0 main CPU, 1 channel plan, 2
         ' FPGA, 3 secondary CPU. The error codes follow the same order, &H100 to &H103 (256 to
         ' 259).
-        If IsChecked(0) Then
+        If IsChecked(TYPE_MAIN_CPU) Then
             If Not Update_MainCPU(readFilePath.mainCpu) Then
                 err = MSG_ERR_UPDATE_MAIN_CPU ' update ERROR
                 GoTo L2
@@ -215,7 +215,7 @@ L1:
 
         Select Case (Target)
             Case TARGET_ZALMENEX_R01D, TARGET_ZALMENEX_R02D, TARGET_ZALMENEX_R02DN, TARGET_ZALMENEX_R03D
-                If IsChecked(1) Then
+                If IsChecked(TYPE_CH_PLAN) Then
                     If Not Update_Ch_Plan(buf) Then
                         err = MSG_ERR_UPDATE_CH_PLAN 'update error
                         GoTo L2
@@ -226,7 +226,7 @@ L1:
         ' TARGET_RMU_01 has no case here, so its FPGA is never written even when box 2 is ticked.
         Select Case (Target)
             Case TARGET_ZALMENEX_R01D, TARGET_ZALMENEX_R02D, TARGET_ZALMENEX_R02DN
-                If IsChecked(2) Then
+                If IsChecked(TYPE_FPGA) Then
                     If Not Update_FPGA(readFilePath.fpga) Then
                         err = MSG_ERR_UPDATE_FPGA 'update error
                         GoTo L2
@@ -236,9 +236,9 @@ L1:
             ' written: fpga goes to flash 1 and fpga2 to flash 2. A failure at any of the four
             ' steps reports &H102.
             Case TARGET_ZALMENEX_R03D
-                If IsChecked(2) Then
+                If IsChecked(TYPE_FPGA) Then
                     'config1
-                    If Not Select_Config_Flash(1) Then
+                    If Not Select_Config_Flash(CFG_FLASH_A) Then
                         err = MSG_ERR_UPDATE_FPGA ' update error
                         GoTo L2
                     End If
@@ -247,7 +247,7 @@ L1:
                         GoTo L2
                     End If
                     'config2
-                    If Not Select_Config_Flash(2) Then
+                    If Not Select_Config_Flash(CFG_FLASH_B) Then
                         err = MSG_ERR_UPDATE_FPGA ' update error
                         GoTo L2
                     End If
@@ -258,7 +258,7 @@ L1:
                 End If
         End Select
 
-        If IsChecked(3) Then
+        If IsChecked(TYPE_RM_CPU) Then
             If Not Update_Rm_CPU(readFilePath.rmCpu) Then
                 err = MSG_ERR_UPDATE_RM_CPU 'update error
                 GoTo L2
@@ -345,7 +345,7 @@ L2:
         ControlVisibleBtn(False, False, False)
         ControlVisibleProgressBar(True)
         SetProgressBarValue(0)
-        ControlBarStyleProgressBar(3)
+        ControlBarStyleProgressBar(STYLE_MARQUEE)
 
         PutProgressBarMsg("Entring to boot loader mode ...")
         ' The unit restarts into the boot loader. The old connection is dropped and then reopened
@@ -357,7 +357,7 @@ L2:
         If Not DisconnectTarget() Then
             Return False
         End If
-        SoftWait(8)
+        SoftWait(WAIT_9SEC)
         If Not ConnectTarget() Then
             Return False
         End If
@@ -378,7 +378,7 @@ L1:
         ControlVisibleBtn(False, False, False)
         ControlVisibleProgressBar(True)
         SetProgressBarValue(0)
-        ControlBarStyleProgressBar(3)
+        ControlBarStyleProgressBar(STYLE_MARQUEE)
 
         PutProgressBarMsg("Now reseting  ...")
         ' There is no reconnect after the reset request. Callers must treat the target as
@@ -390,7 +390,7 @@ L1:
         If Not DisconnectTarget() Then
             Return False
         End If
-        SoftWait(2)
+        SoftWait(WAIT_3SEC)
         Return True
 L1:
         Return False
@@ -463,7 +463,7 @@ L1:
         data.address = CInt("&H" & FrmMain.TxtMainCpuEepAddress.Text)
 
         ' message
-        PutSubLblMsg(0, "Now Reading...")
+        PutSubLblMsg(LBL_MAINCPU_EEPROM, "Now Reading...")
 
 
         If Not CmdTestReadCpuEepromPage(data) Then
@@ -483,12 +483,12 @@ L1:
 
 
         ' message
-        PutSubLblMsg(0, "Read OK!!")
+        PutSubLblMsg(LBL_MAINCPU_EEPROM, "Read OK!!")
         Return
 
 L0:
         ' message
-        PutSubLblMsg(0, "Read NG!!")
+        PutSubLblMsg(LBL_MAINCPU_EEPROM, "Read NG!!")
     End Sub
 
     '########################################
@@ -517,7 +517,7 @@ L0:
 
 
         ' message
-        PutSubLblMsg(0, "Now Writing...")
+        PutSubLblMsg(LBL_MAINCPU_EEPROM, "Now Writing...")
 
         If Not CmdTestWriteCpuEepromPage(data) Then
             ' error
@@ -525,12 +525,12 @@ L0:
         End If
 
         ' message
-        PutSubLblMsg(0, "Write OK!!")
+        PutSubLblMsg(LBL_MAINCPU_EEPROM, "Write OK!!")
         Return
 
 L0:
         ' message
-        PutSubLblMsg(0, "Write NG!!")
+        PutSubLblMsg(LBL_MAINCPU_EEPROM, "Write NG!!")
     End Sub
 
     '########################################
@@ -547,7 +547,7 @@ L0:
         data.address = CInt("&H" & FrmMain.TxtRmEepAddress.Text)
 
         ' message
-        PutSubLblMsg(1, "Now Reading...")
+        PutSubLblMsg(LBL_RMCPU_EEPROM, "Now Reading...")
         If Not CmdRmEepromPageRead(data) Then
             GoTo L0
         End If
@@ -565,13 +565,13 @@ L0:
 
 
         ' message
-        PutSubLblMsg(1, "Read OK!!")
+        PutSubLblMsg(LBL_RMCPU_EEPROM, "Read OK!!")
 
         Return
 
 L0:
         ' message
-        PutSubLblMsg(1, "Read NG!!")
+        PutSubLblMsg(LBL_RMCPU_EEPROM, "Read NG!!")
     End Sub
 
 
@@ -599,7 +599,7 @@ L0:
 
 
         ' message
-        PutSubLblMsg(1, "Now Writing...")
+        PutSubLblMsg(LBL_RMCPU_EEPROM, "Now Writing...")
 
         If Not CmdRmEepromPageWrite(data) Then
             ' error
@@ -607,13 +607,13 @@ L0:
         End If
 
         ' message
-        PutSubLblMsg(1, "Write OK!!")
+        PutSubLblMsg(LBL_RMCPU_EEPROM, "Write OK!!")
 
         Return
 
 L0:
         ' message
-        PutSubLblMsg(1, "Write NG!!")
+        PutSubLblMsg(LBL_RMCPU_EEPROM, "Write NG!!")
     End Sub
 
     '########################################
@@ -629,7 +629,7 @@ L0:
         On Error GoTo L0
 
         ' message
-        PutSubLblMsg(2, "Now Reading...")
+        PutSubLblMsg(LBL_RM_OTHER, "Now Reading...")
 
         If Not CmdRmFuseLockBitRead(info) Then
             GoTo L0
@@ -642,12 +642,12 @@ L0:
         FrmMain.TxtRmOtherFuseLower.Text = info.fuseLower.ToString("X2")
 
         ' message
-        PutSubLblMsg(2, "Read OK!!")
+        PutSubLblMsg(LBL_RM_OTHER, "Read OK!!")
         Return
 
 L0:
         ' message
-        PutSubLblMsg(2, "Read NG!!")
+        PutSubLblMsg(LBL_RM_OTHER, "Read NG!!")
 
     End Sub
 
@@ -671,19 +671,19 @@ L0:
 
 
         ' message
-        PutSubLblMsg(2, "Now Writing...")
+        PutSubLblMsg(LBL_RM_OTHER, "Now Writing...")
 
         If Not CmdRmFuseLockBitWrite(info) Then
             GoTo L0
         End If
 
         ' message
-        PutSubLblMsg(2, "Write OK!!")
+        PutSubLblMsg(LBL_RM_OTHER, "Write OK!!")
         Return
 
 L0:
         ' message
-        PutSubLblMsg(2, "Write NG!!")
+        PutSubLblMsg(LBL_RM_OTHER, "Write NG!!")
     End Sub
 
     '#############################################################################################

@@ -72,7 +72,7 @@ Module modCheckBox
 		Dim nType As Short
 
 		' 1つでもチェックが入っていたら、更新を行う
-		For nType = 0 To 3
+		For nType = modDefine.TYPE_MAIN_CPU To modDefine.TYPE_RM_CPU
 			If (True = IsChecked(nType)) Then
 				Return True
 			End If
@@ -90,19 +90,19 @@ Module modCheckBox
 
 		bState = False
 		Select Case type
-			Case 0
+			Case modDefine.TYPE_MAIN_CPU
                 If (FrmMain.ChkMainCPU.Checked = True) Then
 					bState = True
 				End If
-			Case 1
+			Case modDefine.TYPE_CH_PLAN
                 If (FrmMain.ChkChPlan.Checked = True) Then
 					bState = True
 				End If
-			Case 2
+			Case modDefine.TYPE_FPGA
                 If (FrmMain.ChkFPGA.Checked = True) Then
 					bState = True
 				End If
-			Case 3
+			Case modDefine.TYPE_RM_CPU
                 If (FrmMain.ChkRmCPU.Checked = True) Then
 					bState = True
 				End If

@@ -36,11 +36,11 @@ Module modLbl
 	Public Sub PutSubLblMsg(ByVal lblType As Short, ByVal strMsg As String)
 		' Only 0, 1 and 2 select a label; any other value changes nothing.
 		Select Case lblType
-			Case 0
+			Case LBL_MAINCPU_EEPROM
 				FrmMain.LblMainCpuEepResult.Text = strMsg
-			Case 1
+			Case LBL_RMCPU_EEPROM
 				FrmMain.LblRmEepResult.Text = strMsg
-			Case 2
+			Case LBL_RM_OTHER
 				FrmMain.LblRmOtherResult.Text = strMsg
 		End Select
 	End Sub

@@ -28,9 +28,9 @@ Module modProgressBar
 		' Only 1, 2 and 3 map to a style; other values keep the current one. Marquee animates
 		' without using Value.
 		Select Case Style
-			Case 1 : FrmMain.ProgressBar1.Style = ProgressBarStyle.Blocks
-			Case 2 : FrmMain.ProgressBar1.Style = ProgressBarStyle.Continuous
-			Case 3 : FrmMain.ProgressBar1.Style = ProgressBarStyle.Marquee
+			Case STYLE_BLOCKS : FrmMain.ProgressBar1.Style = ProgressBarStyle.Blocks
+			Case STYLE_CONTINUOUTS : FrmMain.ProgressBar1.Style = ProgressBarStyle.Continuous
+			Case STYLE_MARQUEE : FrmMain.ProgressBar1.Style = ProgressBarStyle.Marquee
 		End Select
 	End Sub
 End Module
