@@ -694,7 +694,6 @@ L0:
 
         Dim data(7) As Byte
         Dim errCode As Integer
-        Dim strBuf As String = ""
 
         ' Both exit paths make the text boxes writable again and re-enable the serial button and
         ' box. After a runtime error, errCode is 0 unless a code was already set.

@@ -147,7 +147,6 @@ ERROR_STATUS:
 
         ' The caller must allocate pRcvData. A reply larger than the array returns False.
         Dim readSize, dataSize, totalReadSize As Integer
-        Dim read_data(2048) As Byte 'm2 changed　1024->2048
         Dim q As Integer = 0
 
         totalReadSize = 0

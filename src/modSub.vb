@@ -73,7 +73,6 @@ exep:
         Dim strFileName As String
         Dim intFileCnt As Integer
         Dim intCpNode As Integer
-        Dim intCpNodeNum As Integer
         Dim intChPlanCnt As Integer
         Dim strChPlan As String
 
@@ -425,7 +424,6 @@ exep:
     ''' list that /d fills.
     ''' </summary>
     Public Sub GetCommandLine()
-        Dim strCommandLine As String = Environment.CommandLine
         Dim strArray() As String = (" " & String.Join(" ", Environment.GetCommandLineArgs(), 1, Environment.GetCommandLineArgs().Length - 1)).Split("/")
         Dim iCounter As Short
         Dim strData As String
@@ -435,7 +433,6 @@ exep:
         Dim strIPAddrSec(3) As String
         Dim intDotIndex As Integer
         Dim strIpAddr As String
-        Dim strIpArray() As String
         Dim strParam As String
         Dim m_strFilePath As modDefine.T_FILE_PATH
         Dim bRet As Boolean

@@ -285,13 +285,6 @@ JumpReadRmFlash:
     ''' </summary>
     Public Function Select_Config_Flash(ByVal Target As Byte) As Boolean
 
-        Dim strFileData() As String
-        Dim tData() As T_DATA
-        Dim tData_Verify() As T_DATA
-
-        ReDim tData(0)
-        ReDim tData_Verify(0)
-
         On Error GoTo JumpSelectConfigFlash
         If selctCfgFlash(Target) = False Then Return False
         Return True
@@ -810,7 +803,6 @@ JumpGetDataSize:
         Dim lDataSize As Integer
         Dim lPaddSize As Integer
         Dim lArrayIndex As Integer
-        Dim From0To1Tmp As Integer
         Dim lSpace As Integer
 
         On Error GoTo JumpMakeMainCpuData
@@ -845,8 +837,8 @@ JumpGetDataSize:
                         lIndex = lAddress And &HFFF
                         tTmp.address = lAddress And &HFF0C00
 
-                        From0To1Tmp = "&H" & Mid(strFile(i), 3, 2)
-                        lSpace = From0To1Tmp - &H5
+                        lSrecLen = "&H" & Mid(strFile(i), 3, 2)
+                        lSpace = lSrecLen - &H5
 
                         For j = 0 To lSpace - 1
                             tTmp.data(lIndex) = CInt("&H" & Mid(strFile(i), 13 + 2 * j, 2))
@@ -880,8 +872,8 @@ JumpGetDataSize:
                         ' The page address keeps only bits 10 to 23, so &H0C0A0712 gives &H0A0400.
                         ptData(lArrayIndex).address = lAddress And APL_ADDRESS_MASK
 
-                        From0To1Tmp = "&H" & Mid(strFile(i), 3, 2)
-                        lSpace = From0To1Tmp - &H5
+                        lSrecLen = "&H" & Mid(strFile(i), 3, 2)
+                        lSpace = lSrecLen - &H5
 
                         For j = 0 To lSpace - 1
                             ptData(lArrayIndex).data(lIndex) = CInt("&H" & Mid(strFile(i), 13 + 2 * j, 2))
