@@ -312,22 +312,22 @@ exep:
     Public Function TrimStrIp(ByVal strIP As String) As String
 
         Dim strNewIP As String = ""
-        Dim intFirstIP As String
-        Dim intSecondIP As String
-        Dim intThirdIP As String
-        Dim intFourthIP As String
+        Dim strFirstIP As String
+        Dim strSecondIP As String
+        Dim strThirdIP As String
+        Dim strFourthIP As String
 
-        intFirstIP = Mid(strIP, 1, 3)
-        intSecondIP = Mid(strIP, 5, 3)
-        intThirdIP = Mid(strIP, 9, 3)
-        intFourthIP = Mid(strIP, 13, 3)
+        strFirstIP = Mid(strIP, 1, 3)
+        strSecondIP = Mid(strIP, 5, 3)
+        strThirdIP = Mid(strIP, 9, 3)
+        strFourthIP = Mid(strIP, 13, 3)
 
-        intFirstIP = CInt(intFirstIP)
-        intSecondIP = CInt(intSecondIP)
-        intThirdIP = CInt(intThirdIP)
-        intFourthIP = CInt(intFourthIP)
+        strFirstIP = CInt(strFirstIP)
+        strSecondIP = CInt(strSecondIP)
+        strThirdIP = CInt(strThirdIP)
+        strFourthIP = CInt(strFourthIP)
 
-        strNewIP = intFirstIP & "." & intSecondIP & "." & intThirdIP & "." & intFourthIP
+        strNewIP = strFirstIP & "." & strSecondIP & "." & strThirdIP & "." & strFourthIP
 
         Return strNewIP
 
