@@ -147,7 +147,7 @@ ERROR_STATUS:
 
         ' The caller must allocate pRcvData. A reply larger than the array returns False.
         Dim readSize, dataSize, totalReadSize As Integer
-        Dim q As Integer = 0
+        Dim readPhase As Integer = 0
 
         totalReadSize = 0
 
@@ -163,7 +163,7 @@ ERROR_STATUS:
                     .Write(sndData, 0, sndSize)
 
                     Do
-                        Select Case q
+                        Select Case readPhase
                             Case 0 'for read only header
                                 ' The header may take several Reads too, each one after the bytes
                                 ' already received.
@@ -178,7 +178,7 @@ ERROR_STATUS:
                                         Return (False)
                                     End If
                                     totalReadSize = 0
-                                    q = 1
+                                    readPhase = 1
                                 End If
 
                             Case 1 ''for read only payload

@@ -122,7 +122,7 @@ Module modEthernet_Anki
         ' Bytes are read only while DataAvailable is true, so Read is never called on an empty
         ' stream. A reply that has not fully come TCP_RCV_TIMEOUT ms after the send gives False.
         Dim readSize, dataSize, totalReadSize As Integer
-        Dim q As Integer = 0
+        Dim readPhase As Integer = 0
         Dim limit As Date
         totalReadSize = 0
 
@@ -138,7 +138,7 @@ Module modEthernet_Anki
                     Do
                         If (.DataAvailable) Then
 
-                            Select Case q
+                            Select Case readPhase
                                 Case 0 'for read only header
                                     ' A header split over segments is put together after the
                                     ' bytes already received.
@@ -155,7 +155,7 @@ Module modEthernet_Anki
                                         End If
 
                                         totalReadSize = 0
-                                        q = 1
+                                        readPhase = 1
                                     End If
 
                                 Case 1 ''for read only payload
