@@ -84,8 +84,8 @@ Module modUdpCommand_Anki
         bytCmd(5) = CByte((lngLength - 9) \ &H100S)            ''MSB data length 1byte
         bytCmd(6) = CByte((lngLength - 9) Mod &H100S)           ''LSB data length 1byte
         bytCmd(7) = DATA_DUMMY                  ''Always FF_H 1byte
-        bytCmd(8) = CHECK_SUM_DUMMY             ''header 1byte
-        bytCmd(9) = CHECK_SUM_DUMMY             ''header 1byte
+        bytCmd(8) = CHECK_SUM_DUMMY             ''check sum (dummy) 1byte
+        bytCmd(9) = CHECK_SUM_DUMMY             ''check sum (dummy) 1byte
 
         ''データ送信------------------------------------------------------------------
         ''Broadcast送信
@@ -191,8 +191,8 @@ Module modUdpCommand_Anki
         bytCmd(5) = CByte((lngLength - 9) \ &H100S)            ''MSB data length 1byte
         bytCmd(6) = CByte((lngLength - 9) Mod &H100S)           ''LSB data length 1byte
         bytCmd(7) = DATA_DUMMY                  ''Always FF_H 1byte
-        bytCmd(8) = CHECK_SUM_DUMMY             ''header 1byte
-        bytCmd(9) = CHECK_SUM_DUMMY             ''header 1byte
+        bytCmd(8) = CHECK_SUM_DUMMY             ''check sum (dummy) 1byte
+        bytCmd(9) = CHECK_SUM_DUMMY             ''check sum (dummy) 1byte
 
         ''データ送信------------------------------------------------------------------
         ''Unicast送信
